@@ -1,0 +1,109 @@
+Imports System.Data.SqlServerCe
+
+''' <summary>
+''' What both forms share: the local database, the user's settings and the text helpers for
+''' queries and print columns.
+''' </summary>
+Public Module KeyCode
+
+    ''' <summary>
+    ''' The local database's connection string. A relative file name in My.Settings is taken
+    ''' beside the program.
+    ''' </summary>
+    Public ReadOnly Property sDatabase() As String
+        Get
+            Return "Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, My.Settings.sVeritabani)
+        End Get
+    End Property
+
+    Public ReadOnly Property sDepo() As String
+        Get
+            Return My.Settings.sDepo
+        End Get
+    End Property
+
+    Public ReadOnly Property sDil() As String
+        Get
+            Return My.Settings.sDil
+        End Get
+    End Property
+
+    Public ReadOnly Property bFiyatKdvHaric() As Boolean
+        Get
+            Return My.Settings.bFiyatKdvHaric
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs a query on the local database; its rows come back in Table1.
+    ''' </summary>
+    Public Function sorgu(ByVal query As String) As DataSet
+        Dim ds As New DataSet
+        Dim da As New SqlCeDataAdapter
+        Dim s As New SqlCeCommand
+        Dim sConnection As New SqlCeConnection(sDatabase)
+        da.SelectCommand = s
+        s.CommandTimeout = 0
+        s.Connection = sConnection
+        s.CommandText = query
+        If sConnection.State = ConnectionState.Closed Then sConnection.Open()
+        da.Fill(ds, "Table1")
+        sConnection.Close()
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' Every SQL text passes through here before it reaches either database.
+    ''' </summary>
+    Public Function sorgu_query(ByVal query As String) As String
+        Return query
+    End Function
+
+    ''' <summary>
+    ''' The month/day/year text that the queries compare dates against: 15.12.2026 gives
+    ''' "12/15/2026". Text that is not a date throws.
+    ''' </summary>
+    Public Function sorgu_tarih_mdy(ByVal tarih As Object) As String
+        Return CDate(tarih).ToString("MM\/dd\/yyyy")
+    End Function
+
+    ''' <summary>
+    ''' An empty value or DBNull becomes sonuc; anything else goes through CDec.
+    ''' </summary>
+    Public Function sorgu_sayi(ByVal deger As Object, ByVal sonuc As Long) As Decimal
+        If deger Is Nothing OrElse deger.ToString = "" Then
+            deger = sonuc
+        End If
+        Return CDec(deger)
+    End Function
+
+    ''' <summary>
+    ''' The text in the user's language; the texts are written in Turkish and stay so.
+    ''' </summary>
+    Public Function sorgu_sDil(ByVal metin As String, ByVal dil As String) As String
+        Return metin
+    End Function
+
+    ''' <summary>
+    ''' Fixed-width text: cut to uzunluk, or filled with spaces on the right.
+    ''' </summary>
+    Public Function degeruzunlukkontrol(ByVal deger As Object, ByVal uzunluk As Integer) As String
+        Return Left(deger.ToString, uzunluk).PadRight(uzunluk)
+    End Function
+
+    ''' <summary>
+    ''' A right-aligned print column: filled with dolgu on the left, or cut to uzunluk.
+    ''' </summary>
+    Public Function sayiuzunlukkontrol_deger(ByVal deger As Object, ByVal uzunluk As Integer, ByVal dolgu As String) As String
+        Return uzunluk_tamamla(deger.ToString, uzunluk, dolgu)
+    End Function
+
+    ''' <summary>
+    ''' Fills metin with dolgu on the left up to uzunluk and keeps its first uzunluk characters:
+    ''' "5.00" with 5 and "0" gives "05.00".
+    ''' </summary>
+    Public Function uzunluk_tamamla(ByVal metin As String, ByVal uzunluk As Integer, ByVal dolgu As String) As String
+        Return Left(metin.PadLeft(uzunluk, CChar(dolgu)), uzunluk)
+    End Function
+
+End Module
