@@ -627,7 +627,7 @@ namespace MobilePrinter.BarcodePrinter
                     if (ch[0] == 'A' || ch[0] == 'B' || ch[0] == 'C' || ch[0] == 'D')
                         if (ch[len - 1] == 'A' || ch[len - 1] == 'B' || ch[len - 1] == 'C' || ch[len - 1] == 'D')
                         {
-                            for (int i = 1; i < len - 2; ++i)
+                            for (int i = 1; i < len - 1; ++i)
                             {
                                 postfix += ch[i].ToString();
                             }
@@ -1730,7 +1730,7 @@ namespace MobilePrinter.BarcodePrinter
                         {
                             // As above, when the value carries its own start and stop letters,
                             // only the characters between them are checked as a number.
-                            for (int i = 1; i < len - 2; ++i)
+                            for (int i = 1; i < len - 1; ++i)
                             {
                                 postfix += ch[i].ToString();
                             }
@@ -3942,7 +3942,7 @@ namespace MobilePrinter.BarcodePrinter
         {
             // The file name is sent quoted; nothing checks its length or whether it exists on the
             // printer.
-            string commandBuf = string.Format("PUTBMP {0}, {1}, \"{2}\"",
+            string commandBuf = string.Format("PUTBMP {0}, {1}, \"{2}\"\r\n",
                 (int)(x * fUnitBase),
                 (int)(y * fUnitBase),
                 downloadedBmpImageFilename);
@@ -3964,12 +3964,11 @@ namespace MobilePrinter.BarcodePrinter
         public static bool PutPCX(float x, float y, string downloadedPcxImageFilename)
         {
             //image filename, Max length 245, pcx file uploaded to the printer
-            string commandBuf = string.Format("PUTBMP {0}, {1}, \"{2}\"",
+            string commandBuf = string.Format("PUTPCX {0}, {1}, \"{2}\"\r\n",
                 (int)(x * fUnitBase),
                 (int)(y * fUnitBase),
                 downloadedPcxImageFilename);
 
-            // The command is built with the same PUTBMP keyword as the method above.
             return WritePrinterCommandBuf(commandBuf);
         }
         #endregion
