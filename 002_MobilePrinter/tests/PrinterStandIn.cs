@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
@@ -19,7 +20,7 @@ namespace MobilePrinter.Tests
         readonly string folder, recordPath;
         readonly Process printer, socat;
 
-        public PrinterStandIn(string name = "TSC-TEST", int port = 0)
+        public PrinterStandIn(string name = "TSC-TEST", int port = 0, bool answering = true)
         {
             folder = Path.Combine(Path.GetTempPath(), "printer-" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(folder);
@@ -37,6 +38,7 @@ namespace MobilePrinter.Tests
                 probe.Stop();
             }
             Port = port;
+            if (!answering) return;
             string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PrinterStandIn.exe");
             printer = Start("mono", string.Format("\"{0}\" --port {1} --serial {2} --record {3} --name {4}", exe, port, printerSide, recordPath, name));
             printer.StandardOutput.ReadLine();
@@ -79,7 +81,7 @@ namespace MobilePrinter.Tests
 
         public void Dispose()
         {
-            foreach (var p in new[] { printer, socat })
+            foreach (var p in new[] { printer, socat }.Where(p => p != null))
             {
                 try { p.Kill(); p.WaitForExit(2000); } catch (InvalidOperationException) { }
             }

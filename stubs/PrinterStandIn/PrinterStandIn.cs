@@ -79,6 +79,8 @@ namespace PrinterStandIn
             string line;
             while ((line = Console.ReadLine()) != null)
                 Operator(line.Trim());
+            // Without an operator it goes on serving its links.
+            Thread.Sleep(Timeout.Infinite);
             return 0;
         }
 
