@@ -1,9 +1,9 @@
 -- Sample data to try DordeTra with: customers, stocks with barcodes and prices, price types,
 -- currency rates, and the sample user's (PersonelNo 1) permission for the order form.
 
-INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu) VALUES ('120001', 'Yıldız Market', '1', 0);
-INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu) VALUES ('120002', 'Deniz Gıda Ltd.', '2', 5);
-INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu) VALUES ('320001', 'Anadolu Toptan', 'A', 0);
+INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu, bListelendimi) VALUES ('120001', 'Yıldız Market', '1', 0, 0);
+INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu, bListelendimi) VALUES ('120002', 'Deniz Gıda Ltd.', '2', 5, 0);
+INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu, bListelendimi) VALUES ('320001', 'Anadolu Toptan', 'A', 0, 1);
 INSERT INTO tbFirmaHareketi (nHareketID, nFirmaID, dteIslemTarihi, sCariIslem, sAciklama, lBorcTutar, lAlacakTutar) VALUES (1, 1, '12/01/2026', 'FT', 'Devir', 1500, 0);
 INSERT INTO tbFirmaHareketi (nHareketID, nFirmaID, dteIslemTarihi, sCariIslem, sAciklama, lBorcTutar, lAlacakTutar) VALUES (2, 1, '12/05/2026', 'TH', 'Tahsilat', 0, 400);
 

@@ -37,19 +37,46 @@ Public Module KeyCode
     ''' <summary>
     ''' Runs a query on the local database; its rows come back in Table1.
     ''' </summary>
-    Public Function sorgu(ByVal query As String) As DataSet
+    Public Function sorgu(ByVal query As String, ByVal ParamArray parametreler() As SqlCeParameter) As DataSet
         Dim ds As New DataSet
         Dim da As New SqlCeDataAdapter
-        Dim s As New SqlCeCommand
         Dim sConnection As New SqlCeConnection(sDatabase)
-        da.SelectCommand = s
-        s.CommandTimeout = 0
-        s.Connection = sConnection
-        s.CommandText = query
+        da.SelectCommand = komut(sConnection, query, parametreler)
         If sConnection.State = ConnectionState.Closed Then sConnection.Open()
         da.Fill(ds, "Table1")
         sConnection.Close()
         Return ds
+    End Function
+
+    ''' <summary>
+    ''' Runs an INSERT, UPDATE or DELETE on the local database and returns the rows it touched.
+    ''' </summary>
+    Public Function sorgu_calistir(ByVal query As String, ByVal ParamArray parametreler() As SqlCeParameter) As Integer
+        Dim sConnection As New SqlCeConnection(sDatabase)
+        sConnection.Open()
+        sorgu_calistir = komut(sConnection, query, parametreler).ExecuteNonQuery()
+        sConnection.Close()
+    End Function
+
+    ''' <summary>
+    ''' The first column of a query's first row on the local database; Nothing where it has no row.
+    ''' </summary>
+    Public Function sorgu_deger(ByVal query As String, ByVal ParamArray parametreler() As SqlCeParameter) As Object
+        Dim sConnection As New SqlCeConnection(sDatabase)
+        sConnection.Open()
+        sorgu_deger = komut(sConnection, query, parametreler).ExecuteScalar()
+        sConnection.Close()
+    End Function
+
+    Private Function komut(ByVal sConnection As SqlCeConnection, ByVal query As String, ByVal parametreler() As SqlCeParameter) As SqlCeCommand
+        Dim s As New SqlCeCommand
+        s.CommandTimeout = 0
+        s.Connection = sConnection
+        s.CommandText = sorgu_query(query)
+        For Each p As SqlCeParameter In parametreler
+            s.Parameters.Add(p)
+        Next
+        Return s
     End Function
 
     ''' <summary>

@@ -1,7 +1,7 @@
 -- DordeTra's database: the tables and columns that frm_tbSiparis and frm_tbTalep read and
 -- write. The local database and the central server share it. Each statement ends with ';'.
 
-CREATE TABLE tbFirma (nFirmaID INT IDENTITY(1,1) PRIMARY KEY, sKodu NVARCHAR(20), sAciklama NVARCHAR(60), sFiyatTipi NVARCHAR(10), nOzelIskontosu FLOAT);
+CREATE TABLE tbFirma (nFirmaID INT IDENTITY(1,1) PRIMARY KEY, sKodu NVARCHAR(20), sAciklama NVARCHAR(60), sFiyatTipi NVARCHAR(10), nOzelIskontosu FLOAT, bListelendimi BIT);
 CREATE TABLE tbFirmaHareketi (nHareketID INT, nFirmaID INT, dteIslemTarihi DATETIME, dteValorTarihi DATETIME, sCariIslem NVARCHAR(10), sAciklama NVARCHAR(60), lBorcTutar FLOAT, lAlacakTutar FLOAT, sEvrakNo NVARCHAR(20), lVadeFarki FLOAT, sHangiUygulama NVARCHAR(10), sHareketTipi NVARCHAR(10), sKullaniciAdi NVARCHAR(50), dteKayitTarihi DATETIME, sDovizCinsi1 NVARCHAR(10), lDovizMiktari1 FLOAT, lDovizKuru1 FLOAT, sDovizCinsi2 NVARCHAR(10), lDovizMiktari2 FLOAT, lDovizKuru2 FLOAT, sSonKullaniciAdi NVARCHAR(50), dteSonUpdateTarihi DATETIME);
 CREATE TABLE tbFirmaSinifi (nFirmaID INT, sSinifKodu1 NVARCHAR(20), sSinifKodu2 NVARCHAR(20), sSinifKodu3 NVARCHAR(20), sSinifKodu4 NVARCHAR(20), sSinifKodu5 NVARCHAR(20));
 CREATE TABLE tbMusteri (nMusteriID INT IDENTITY(1,1) PRIMARY KEY, lKodu NVARCHAR(20), sAdi NVARCHAR(30), sSoyadi NVARCHAR(30));
@@ -26,7 +26,7 @@ CREATE TABLE tbStokFisiDetayi (nIslemID INT IDENTITY(1,1) PRIMARY KEY, nStokFisi
 CREATE TABLE tbStokFisiOdemePlani (nStokFisiID INT, dteVadeTarihi DATETIME, lTutari FLOAT, sCariIslem NVARCHAR(10), nCariHareketID INT);
 
 CREATE TABLE tbSiparis (nSiparisID INT, nSiparisTipi INT, lSiparisNo INT, nFirmaID INT, sDepo NVARCHAR(10), nStokID INT, dteSiparisTarihi DATETIME, dteTeslimTarihi DATETIME, sSiparisIslem NVARCHAR(10), nReceteNo INT, sSiparisiAlan NVARCHAR(60), sSiparisiVeren NVARCHAR(60), sFiyatTipi NVARCHAR(10), lMiktari FLOAT, sAmbalaj NVARCHAR(10), sBirimCinsi NVARCHAR(10), lBirimMiktar FLOAT, lFiyati FLOAT, lTutari FLOAT, sAsortiTipi NVARCHAR(10), sAsortiMiktari FLOAT, nKdvOrani FLOAT, nIskontoYuzdesi FLOAT, lIskontosuzTutari FLOAT, sSaticiRumuzu NVARCHAR(20), sKullaniciAdi NVARCHAR(50), dteKayitTarihi DATETIME, bKapandimi INT, lReserveMiktari FLOAT, nPartiID INT, sHangiUygulama NVARCHAR(10), nValorGun INT, sDovizCinsi NVARCHAR(10), lDovizFiyati FLOAT, lDovizKuru FLOAT, sSatirAciklama NVARCHAR(60));
-CREATE TABLE tbSiparisAciklamasi (nSiparisTipi INT, lSiparisNo INT, nFirmaID INT, dteSiparisTarihi DATETIME, sAciklama1 NVARCHAR(60), sAciklama2 NVARCHAR(60), sAciklama3 NVARCHAR(60), sAciklama4 NVARCHAR(60), sAciklama5 NVARCHAR(60));
+CREATE TABLE tbSiparisAciklamasi (nSiparisTipi INT, lSiparisNo INT, nFirmaID INT, sAciklama1 NVARCHAR(60), sAciklama2 NVARCHAR(60), sAciklama3 NVARCHAR(60), sAciklama4 NVARCHAR(60), sAciklama5 NVARCHAR(60));
 CREATE TABLE tbProtokol (sFirmaKodu NVARCHAR(20), sKodu NVARCHAR(30), sFiyatTipi NVARCHAR(10), lFiyat FLOAT, nKdvOrani FLOAT, nIskontoYuzdesi1 FLOAT, nIskontoYuzdesi2 FLOAT, nIskontoYuzdesi3 FLOAT, nIskontoYuzdesi4 FLOAT);
 
 CREATE TABLE ASTOKETIKETTALEPBASLIK (IND INT IDENTITY(1,1) PRIMARY KEY, TARIH DATETIME, BELGENO NVARCHAR(20), ACIKLAMA NVARCHAR(60), KOD1 NVARCHAR(50), KOD2 NVARCHAR(50), KOD3 NVARCHAR(50), KOD4 NVARCHAR(50), KOD5 NVARCHAR(50), SONUC NVARCHAR(30), DEPO NVARCHAR(10), TDEPO NVARCHAR(10), AKTIF INT, TRANSFER INT, HESAPNO INT, HESAPADI NVARCHAR(60));

@@ -61,8 +61,7 @@ Partial Public Class frm_tbSiparis
 
             End If
 
-            ' Order type 2 prices from lAlis. This branch leaves lFiyat and lTutari unset, and the
-            ' steps after the agreement block rewrite lBrutFiyat and lBrutTutar from them.
+            ' Order type 2 prices from lAlis, through lFiyat and lTutari like the other branches.
             If nSiparisTipi = 2 Then
 
                 sFiyatTipi = sFiyatA
@@ -71,6 +70,8 @@ Partial Public Class frm_tbSiparis
                 yeni_("lBrutFiyat") = sorgu_sayi(y_stok("lAlis"), 0)
                 yeni_("lTutari") = yeni_("lMiktari") * sorgu_sayi(y_stok("lAlis"), 0)
                 yeni_("lBrutTutar") = yeni_("lMiktari") * sorgu_sayi(y_stok("lAlis"), 0)
+                lFiyat = sorgu_sayi(y_stok("lAlis"), 0)
+                lTutari = lFiyat * mevcut
 
             ElseIf nSiparisTipi = 1 Then
 
@@ -292,7 +293,7 @@ Partial Public Class frm_tbSiparis
             ' through CLng, which rounds half to even, so 14.5 is stored as 14.
             yeni_("nIskontoYuzdesi") = ((yeni_("lBrutFiyat") - dIsk4) / yeni_("lBrutFiyat")) * 100
 
-            dblIskontoTutari = CDec(dblIskontolu * yeni_("lMiktari"))
+            dblIskontoTutari = CDec(dIsk4 * yeni_("lMiktari"))
 
             yeni_("lTutari") = dblIskontoTutari
             yeni_("lIskontoTutari") = yeni_("lBrutTutar") - dblIskontoTutari

@@ -388,7 +388,7 @@ Partial Public Class frm_tbSiparis
                     Case 2
                         degeryay(collMiktari.MappingName, True)
                     Case 3
-                    Case 4
+                    Case 5
                         degeryay(colnKdvOrani.MappingName, True)
                     Case 6
                         degeryay(collFiyati.MappingName, True)

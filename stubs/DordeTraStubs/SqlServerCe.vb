@@ -116,10 +116,46 @@ Namespace System.Data.SqlServerCe
 
         Public SelectCommand As SqlCeCommand
 
+        ''' <summary>
+        ''' Adds the rows to srcTable, as SqlCeDataAdapter does; a repeated column name gets 1, 2, ...
+        ''' SQL Server Compact types every column. SQLite types an expression only from its first
+        ''' row, so without one DordeTra's prefixes decide: l and n numbers, dte dates, others text.
+        ''' </summary>
         Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
-            Using komut As SqliteCommand = SelectCommand.sqlite_komutu(), da As New SqliteDataAdapter(komut)
-                Return da.Fill(dataSet, srcTable)
+            Using komut As SqliteCommand = SelectCommand.sqlite_komutu(), okuyucu As SqliteDataReader = komut.ExecuteReader()
+                Dim tablo As DataTable = dataSet.Tables(srcTable)
+                If tablo Is Nothing Then tablo = dataSet.Tables.Add(srcTable)
+                Dim adlar(okuyucu.FieldCount - 1) As String
+                For i As Integer = 0 To adlar.Length - 1
+                    Dim ad As String = okuyucu.GetName(i)
+                    Dim n As Integer = 0
+                    Do While Array.IndexOf(adlar, If(n = 0, ad, ad & n), 0, i) >= 0
+                        n += 1
+                    Loop
+                    adlar(i) = If(n = 0, ad, ad & n)
+                    If Not tablo.Columns.Contains(adlar(i)) Then tablo.Columns.Add(adlar(i), kolon_tipi(okuyucu.GetFieldType(i), ad))
+                Next
+                Dim sayi As Integer = 0
+                Dim degerler(adlar.Length - 1) As Object
+                Do While okuyucu.Read()
+                    okuyucu.GetValues(degerler)
+                    Dim satir As DataRow = tablo.NewRow()
+                    For i As Integer = 0 To adlar.Length - 1
+                        satir(adlar(i)) = degerler(i)
+                    Next
+                    tablo.Rows.Add(satir)
+                    satir.AcceptChanges()
+                    sayi += 1
+                Loop
+                Return sayi
             End Using
+        End Function
+
+        Private Shared Function kolon_tipi(ByVal tip As Type, ByVal ad As String) As Type
+            If tip IsNot GetType(Object) Then Return tip
+            If Text.RegularExpressions.Regex.IsMatch(ad, "^[ln][A-Z]") Then Return GetType(Double)
+            If ad.StartsWith("dte") Then Return GetType(DateTime)
+            Return GetType(String)
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,102 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' What the tests share: a fresh local database from the schema and the sample data, the order
+''' form opened through Form_Main, keys and dialogs.
+''' </summary>
+Module Yardimci
+
+    ''' <summary>A new local database file, which KeyCode uses from now on.</summary>
+    Public Sub Veritabani_kur()
+        Dim dosya As String = Path.Combine(Path.GetTempPath(), "dordetra-" & Guid.NewGuid.ToString("N") & ".sdf")
+        Dim klasor As String = AppDomain.CurrentDomain.BaseDirectory
+        VeritabaniKur.VeritabaniKur.kur(dosya, {Path.Combine(klasor, "Veritabani.sql"), Path.Combine(klasor, "ornek_veri.sql")})
+        DordeTra.My.MySettings.Default.sVeritabani = dosya
+    End Sub
+
+    ''' <summary>Opens an order through Form_Main's button, as a user does.</summary>
+    Public Function Siparis_ac(ByVal nFirmaID As Long, ByVal nSiparisTipi As Integer, ByVal dteTarih As Date, ByVal lSiparisNo As Long) As frm_tbSiparis
+        Dim ana As New Form_Main
+        ana.Show()
+        ana.sec_nFirmaID.SelectedValue = nFirmaID
+        ana.sec_nSiparisTipi.Text = nSiparisTipi.ToString
+        ana.txt_dteSiparisTarihi.Value = dteTarih
+        ana.txt_lSiparisNo.Value = lSiparisNo
+        ana.btn_Siparis.PerformClick()
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of frm_tbSiparis).Last
+    End Function
+
+    ''' <summary>The order's lines as the grid shows them.</summary>
+    Public Function Satir(ByVal frm As frm_tbSiparis, ByVal i As Integer) As DataRow
+        Return CType(frm.dg.DataSource, DataTable).Rows(i)
+    End Function
+
+    ''' <summary>Edits a grid cell through the entry box and the Değiş button.</summary>
+    Public Sub Hucre(ByVal frm As frm_tbSiparis, ByVal satir As Integer, ByVal kolon As Integer, ByVal metin As String)
+        frm.TabControl1.SelectedIndex = 0
+        frm.dg.CurrentCell = New DataGridCell(satir, kolon)
+        frm.txt_sAra.Text = metin
+        frm.btn_degistir.PerformClick()
+    End Sub
+
+    ''' <summary>Presses a key on a control.</summary>
+    Public Sub Tus(ByVal kontrol As Control, ByVal tus As Keys)
+        kontrol.GetType.GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(kontrol, {New KeyEventArgs(tus)})
+    End Sub
+
+    ''' <summary>Raises a control's Validating, as leaving it does.</summary>
+    Public Sub Dogrula(ByVal kontrol As Control)
+        kontrol.GetType.GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(kontrol, {New System.ComponentModel.CancelEventArgs})
+    End Sub
+
+    ''' <summary>Adds a stock line through the entry box.</summary>
+    Public Sub Ekle(ByVal frm As frm_tbSiparis, ByVal metin As String)
+        frm.txt_sAra.Text = metin
+        Tus(frm.txt_sAra, Keys.Enter)
+    End Sub
+
+    ''' <summary>
+    ''' Runs action while every dialog it opens is answered (the default button) and its
+    ''' caption and text kept.
+    ''' </summary>
+    Public Function Diyaloglar(ByVal action As Action, Optional ByVal cevap As DialogResult = DialogResult.OK) As List(Of String)
+        Dim gorulen As New List(Of String)
+        Dim bitti As Boolean = False
+        Dim izleyici As New Thread(Sub()
+                                       Dim ele As New HashSet(Of Form)
+                                       Do Until Volatile.Read(bitti)
+                                           Thread.Sleep(100)
+                                           Dim acik() As Form
+                                           Try
+                                               acik = Application.OpenForms.OfType(Of Form).ToArray
+                                           Catch ex As InvalidOperationException
+                                               Continue Do
+                                           End Try
+                                           For Each f As Form In acik
+                                               If f.Visible AndAlso f.IsHandleCreated AndAlso f.Modal AndAlso ele.Add(f) Then
+                                                   SyncLock gorulen
+                                                       gorulen.Add(f.Text)
+                                                   End SyncLock
+                                                   f.BeginInvoke(Sub()
+                                                                     f.DialogResult = cevap
+                                                                     f.Close()
+                                                                 End Sub)
+                                               End If
+                                           Next
+                                       Loop
+                                   End Sub)
+        izleyici.IsBackground = True
+        izleyici.Start()
+        Try
+            action()
+        Finally
+            Volatile.Write(bitti, True)
+            izleyici.Join()
+        End Try
+        Return gorulen
+    End Function
+
+End Module
