@@ -190,7 +190,7 @@ Partial Public Class frm_tbSiparis
         Me.collDovizKuru.Width = 45
         Me.DataGridTableStyle1.GridColumnStyles.Add(Me.collDovizKuru)
         Me.TabPage1.Controls.Add(Me.dg)
-        Me.lbl_info.Location = New System.Drawing.Point(0, 153)
+        Me.lbl_info.Location = New System.Drawing.Point(0, 156)
         Me.lbl_info.Size = New System.Drawing.Size(60, 20)
         Me.lbl_info.Text = "Ekle"
         Me.TabPage1.Controls.Add(Me.lbl_info)
@@ -201,40 +201,40 @@ Partial Public Class frm_tbSiparis
         Me.sec_sKod.Size = New System.Drawing.Size(130, 20)
         Me.TabPage1.Controls.Add(Me.sec_sKod)
         Me.sec_sKod.Visible = False
-        Me.txt_dteTarih1.Location = New System.Drawing.Point(60, 174)
+        Me.txt_dteTarih1.Location = New System.Drawing.Point(60, 176)
         Me.txt_dteTarih1.Size = New System.Drawing.Size(130, 20)
         Me.TabPage1.Controls.Add(Me.txt_dteTarih1)
         Me.txt_dteTarih1.Visible = False
         Me.btn_degistir.Location = New System.Drawing.Point(192, 152)
-        Me.btn_degistir.Size = New System.Drawing.Size(40, 20)
+        Me.btn_degistir.Size = New System.Drawing.Size(40, 22)
         Me.btn_degistir.Text = "Değiş"
         Me.TabPage1.Controls.Add(Me.btn_degistir)
-        Me.Button1.Location = New System.Drawing.Point(0, 198)
-        Me.Button1.Size = New System.Drawing.Size(44, 20)
+        Me.Button1.Location = New System.Drawing.Point(0, 200)
+        Me.Button1.Size = New System.Drawing.Size(44, 22)
         Me.Button1.Text = "Fiyat"
         Me.TabPage1.Controls.Add(Me.Button1)
-        Me.Button5.Location = New System.Drawing.Point(46, 198)
-        Me.Button5.Size = New System.Drawing.Size(44, 20)
-        Me.Button5.Text = "Envanter"
+        Me.Button5.Location = New System.Drawing.Point(46, 200)
+        Me.Button5.Size = New System.Drawing.Size(44, 22)
+        Me.Button5.Text = "Stok"
         Me.TabPage1.Controls.Add(Me.Button5)
-        Me.Button6.Location = New System.Drawing.Point(92, 198)
-        Me.Button6.Size = New System.Drawing.Size(44, 20)
-        Me.Button6.Text = "Hareket"
+        Me.Button6.Location = New System.Drawing.Point(92, 200)
+        Me.Button6.Size = New System.Drawing.Size(44, 22)
+        Me.Button6.Text = "Hrk."
         Me.TabPage1.Controls.Add(Me.Button6)
-        Me.Button10.Location = New System.Drawing.Point(138, 198)
-        Me.Button10.Size = New System.Drawing.Size(44, 20)
+        Me.Button10.Location = New System.Drawing.Point(138, 200)
+        Me.Button10.Size = New System.Drawing.Size(44, 22)
         Me.Button10.Text = "Düzelt"
         Me.TabPage1.Controls.Add(Me.Button10)
-        Me.Button15.Location = New System.Drawing.Point(184, 198)
-        Me.Button15.Size = New System.Drawing.Size(48, 20)
+        Me.Button15.Location = New System.Drawing.Point(184, 200)
+        Me.Button15.Size = New System.Drawing.Size(48, 22)
         Me.Button15.Text = "Yay"
         Me.TabPage1.Controls.Add(Me.Button15)
-        Me.lbl_Yekun.Location = New System.Drawing.Point(120, 222)
+        Me.lbl_Yekun.Location = New System.Drawing.Point(120, 244)
         Me.lbl_Yekun.Size = New System.Drawing.Size(112, 20)
         Me.TabPage1.Controls.Add(Me.lbl_Yekun)
         Me.lbl_Yekun.TextAlign = System.Drawing.ContentAlignment.TopRight
-        Me.Label2.Location = New System.Drawing.Point(0, 222)
-        Me.Label2.Size = New System.Drawing.Size(120, 20)
+        Me.Label2.Location = New System.Drawing.Point(0, 226)
+        Me.Label2.Size = New System.Drawing.Size(232, 18)
         Me.TabPage1.Controls.Add(Me.Label2)
         Me.txt_dteFisTarihi.Location = New System.Drawing.Point(4, 4)
         Me.txt_dteFisTarihi.Size = New System.Drawing.Size(110, 20)
@@ -412,9 +412,10 @@ Partial Public Class frm_tbSiparis
         Me.TabControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Timer1.Interval = 1000
         Me.Timer1.Enabled = True
-        Me.ClientSize = New System.Drawing.Size(240, 290)
+        Me.ClientSize = New System.Drawing.Size(240, 294)
         Me.Controls.Add(Me.TabControl1)
         Me.Text = "Sipariş"
+        Me.Font = New System.Drawing.Font("Tahoma", 8.0!)
         '
         'The handlers in the code files.
         '

@@ -3,23 +3,7 @@
 ''' type 1, balance 1100), CAY001 at 240 with 20% VAT, SKR002 (class KL, 4 a pack) at 220 with 10%.
 ''' </summary>
 Public Class SiparisTests
-    Implements IDisposable
-
-    Public Sub New()
-        Veritabani_kur()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Diyaloglar(Sub()
-                       For Each f As Form In Application.OpenForms.OfType(Of Form).ToList
-                           f.Dispose()
-                       Next
-                   End Sub)
-    End Sub
-
-    Private Function Sayi(ByVal sorgu As String) As Decimal
-        Return KeyCode.sorgu_sayi(KeyCode.sorgu_deger(sorgu), 0)
-    End Function
+    Inherits SiparisOrtami
 
     <Fact>
     Public Sub Acilan_siparis_satirlari_toplamlari_ve_cari_bakiyeyi_gosterir()

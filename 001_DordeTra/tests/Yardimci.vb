@@ -2,6 +2,9 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Threading
 
+' The forms and the settings are shared, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' What the tests share: a fresh local database from the schema and the sample data, the order
 ''' form opened through Form_Main, keys and dialogs.
@@ -100,3 +103,28 @@ Module Yardimci
     End Function
 
 End Module
+
+''' <summary>
+''' A test class on a fresh local database, whose forms are gone after each test.
+''' </summary>
+Public MustInherit Class SiparisOrtami
+    Implements IDisposable
+
+    Public Sub New()
+        Veritabani_kur()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        DordeTra.My.MySettings.Default.bFiyatKdvHaric = False
+        Diyaloglar(Sub()
+                       For Each f As Form In Application.OpenForms.OfType(Of Form).ToList
+                           f.Dispose()
+                       Next
+                   End Sub)
+    End Sub
+
+    Protected Function Sayi(ByVal sorgu As String) As Decimal
+        Return KeyCode.sorgu_sayi(KeyCode.sorgu_deger(sorgu), 0)
+    End Function
+
+End Class
