@@ -27,6 +27,11 @@ Partial Public Class frm_tbSiparis
     Private ds_stok As DataSet
 
     Private Sub frm_tbSiparis_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The user's permission for this form, on the central server: refused, the form closes.
+        If Not yetki_kontrol(My.Settings.nKullaniciNo, Me.Name) Then
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
+            Return
+        End If
         ds_tbSiparis = New DataSet
         ds_tbSiparisToplam = New DataSet
         ds_tbDovizCinsi = KeyCode.sorgu("SELECT '' AS sDovizCinsi UNION SELECT DISTINCT sDovizCinsi FROM tbDovizKuru")
@@ -58,6 +63,8 @@ Partial Public Class frm_tbSiparis
         Dataload_tbFirma(dr_baslik("sKodu"))
 
         Dataload_tbSiparis(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID)
+        ' An order that has no lines here is shown from the central server, where it may be.
+        If ds_tbSiparis.Tables(0).Rows.Count = 0 Then Dataload_tbSiparis_SQL(sorgu_tarih_mdy(dteSiparisTarihi), nSiparisTipi, lSiparisNo, nFirmaID)
         yeni = sorgu_sAciklama_kontrol(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID)
         Yuklendi = True
     End Sub

@@ -414,6 +414,7 @@ Partial Public Class frm_tbSiparis
         Me.Timer1.Enabled = True
         Me.ClientSize = New System.Drawing.Size(240, 294)
         Me.Controls.Add(Me.TabControl1)
+        Me.Name = "frm_tbSiparis"
         Me.Text = "Sipariş"
         Me.Font = New System.Drawing.Font("Tahoma", 8.0!)
         '

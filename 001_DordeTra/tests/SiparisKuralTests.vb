@@ -4,8 +4,13 @@
 ''' VAT-inclusive listing); CAY001 1:240 2:216 3:204 A:150 at 20% VAT, SKR002 (KL, 4 a pack)
 ''' 1:220 2:198 at 10%, KHV003 at 6 USD (42.25) at 20%.
 ''' </summary>
+<Collection("Merkez")>
 Public Class SiparisKuralTests
     Inherits SiparisOrtami
+
+    Public Sub New(ByVal merkez As MerkezSunucusu)
+        MyBase.New(merkez)
+    End Sub
 
     <Theory>
     <InlineData(1, 1, "CAY001", False, 0, 200, 200)>

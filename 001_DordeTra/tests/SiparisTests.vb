@@ -2,8 +2,13 @@
 ''' The order form's jobs, each from Form_Main's button on the sample data: customer 1 (price
 ''' type 1, balance 1100), CAY001 at 240 with 20% VAT, SKR002 (class KL, 4 a pack) at 220 with 10%.
 ''' </summary>
+<Collection("Merkez")>
 Public Class SiparisTests
     Inherits SiparisOrtami
+
+    Public Sub New(ByVal merkez As MerkezSunucusu)
+        MyBase.New(merkez)
+    End Sub
 
     <Fact>
     Public Sub Acilan_siparis_satirlari_toplamlari_ve_cari_bakiyeyi_gosterir()

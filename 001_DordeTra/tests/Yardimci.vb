@@ -19,6 +19,14 @@ Module Yardimci
         DordeTra.My.MySettings.Default.sVeritabani = dosya
     End Sub
 
+    ''' <summary>Runs a batch on the central server; a query gives its first value.</summary>
+    Public Function Merkez(ByVal sql As String) As Object
+        Using baglanti As New SqlClient.SqlConnection(DordeTra.My.MySettings.Default.sConnection)
+            baglanti.Open()
+            Return New SqlClient.SqlCommand(sql, baglanti).ExecuteScalar()
+        End Using
+    End Function
+
     ''' <summary>Opens an order through Form_Main's button, as a user does.</summary>
     Public Function Siparis_ac(ByVal nFirmaID As Long, ByVal nSiparisTipi As Integer, ByVal dteTarih As Date, ByVal lSiparisNo As Long) As frm_tbSiparis
         Dim ana As New Form_Main
@@ -29,7 +37,7 @@ Module Yardimci
         ana.txt_lSiparisNo.Value = lSiparisNo
         ana.btn_Siparis.PerformClick()
         Application.DoEvents()
-        Return Application.OpenForms.OfType(Of frm_tbSiparis).Last
+        Return Application.OpenForms.OfType(Of frm_tbSiparis).LastOrDefault
     End Function
 
     ''' <summary>The order's lines as the grid shows them.</summary>
@@ -107,15 +115,18 @@ End Module
 ''' <summary>
 ''' A test class on a fresh local database, whose forms are gone after each test.
 ''' </summary>
+<Collection("Merkez")>
 Public MustInherit Class SiparisOrtami
     Implements IDisposable
 
-    Public Sub New()
+    Public Sub New(ByVal merkez As MerkezSunucusu)
         Veritabani_kur()
+        DordeTra.My.MySettings.Default.sConnection = merkez.sConnection
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         DordeTra.My.MySettings.Default.bFiyatKdvHaric = False
+        DordeTra.My.MySettings.Default.nKullaniciNo = 1
         Diyaloglar(Sub()
                        For Each f As Form In Application.OpenForms.OfType(Of Form).ToList
                            f.Dispose()
@@ -127,4 +138,42 @@ Public MustInherit Class SiparisOrtami
         Return KeyCode.sorgu_sayi(KeyCode.sorgu_deger(sorgu), 0)
     End Function
 
+End Class
+
+''' <summary>
+''' The central server's stand-in on a free port with the schema and the sample data, started
+''' before the first test that needs it and stopped after the last.
+''' </summary>
+Public Class MerkezSunucusu
+    Implements IDisposable
+
+    Public ReadOnly sConnection As String
+    Private ReadOnly sunucu As Process
+
+    Public Sub New()
+        Dim bos As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        bos.Start()
+        Dim port As Integer = CType(bos.LocalEndpoint, Net.IPEndPoint).Port
+        bos.Stop()
+        Dim klasor As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim dosya As String = Path.Combine(Path.GetTempPath(), "merkez-" & Guid.NewGuid.ToString("N") & ".db")
+        Dim bilgi As New ProcessStartInfo("mono", String.Join(" ", {Path.Combine(klasor, "SqlSunucu.exe"), port, dosya, Path.Combine(klasor, "Veritabani.sql"), Path.Combine(klasor, "ornek_veri.sql")}))
+        bilgi.UseShellExecute = False
+        bilgi.RedirectStandardOutput = True
+        bilgi.RedirectStandardError = True
+        sunucu = Process.Start(bilgi)
+        sunucu.StandardOutput.ReadLine()
+        sConnection = "Data Source=127.0.0.1," & port & ";Initial Catalog=DordeTra;User ID=dordetra;Password=dordetra"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        sunucu.Kill()
+        sunucu.WaitForExit()
+    End Sub
+
+End Class
+
+<CollectionDefinition("Merkez")>
+Public Class MerkezKoleksiyonu
+    Implements ICollectionFixture(Of MerkezSunucusu)
 End Class
