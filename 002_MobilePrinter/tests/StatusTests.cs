@@ -98,7 +98,7 @@ namespace MobilePrinter.Tests
                 port.closeport();
                 Assert.Equal("SIZE 50 mm, 30 mm\nSPEED 4\nDENSITY 8\nBLINE 2 mm, 0 mm\nCLS\nTEXT 10,20 ,\"3\" ,0 ,1 ,1 ,\"TXT\"\n" +
                     "BARCODE 10,60 ,\"128\" ,50 ,1 ,0 ,2 ,2 ,\"ABC\"\nPRINT 1, 2\nSOUND 1,100\nB\nFORMFEED\nSET TEAR OFF\n" +
-                    "DOWNLOAD F,\"F.BAS\",4,FORM", printer.Record("FORM"));
+                    "DOWNLOAD F,\"F.BAS\",4,FORM", printer.Record(",4,FORM"));
             }
             File.Delete(file);
         }
