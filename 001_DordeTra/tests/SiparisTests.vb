@@ -60,6 +60,28 @@ Public Class SiparisTests
     End Sub
 
     <Fact>
+    Public Sub Birim_fiyat_tipi_teslim_tarihi_ve_para_birimi_secilerek_degisir()
+        Dim frm As frm_tbSiparis = Siparis_ac(1, 1, #12/15/2026#, 7)
+        Ekle(frm, "2*CAY001")
+        frm.dg.CurrentCell = New DataGridCell(0, 3)
+        frm.sec_sKod.Text = "KOLI"
+        frm.btn_degistir.PerformClick()
+        frm.dg.CurrentCell = New DataGridCell(0, 4)
+        frm.sec_sKod.SelectedValue = "2"
+        frm.btn_degistir.PerformClick()
+        frm.dg.CurrentCell = New DataGridCell(0, 14)
+        frm.txt_dteTarih1.Value = #12/20/2026#
+        frm.btn_degistir.PerformClick()
+        frm.dg.CurrentCell = New DataGridCell(0, 15)
+        frm.sec_sKod.SelectedValue = "USD"
+        frm.btn_degistir.PerformClick()
+
+        Assert.Equal("KOLI|12|24|2|USD", KeyCode.sorgu_deger("SELECT sBirimCinsi || '|' || CAST(lBirimMiktar AS INT) || '|' || CAST(lMiktari AS INT) || '|' || sFiyatTipi || '|' || sDovizCinsi FROM tbSiparis"))
+        Assert.Equal(1D, Sayi("SELECT COUNT(*) FROM tbSiparis WHERE dteTeslimTarihi = '12/20/2026'"))
+        Assert.Equal(24D * 216, Math.Round(Sayi("SELECT lTutari FROM tbSiparis"), 2))
+    End Sub
+
+    <Fact>
     Public Sub Duzelt_sekmesi_hesaplar_kaydeder_ve_vazgecer()
         Dim frm As frm_tbSiparis = Siparis_ac(1, 1, #12/15/2026#, 7)
         Ekle(frm, "3*CAY001")

@@ -76,6 +76,22 @@ namespace MobilePrinter.Tests
         [InlineData(BarcodeType.Interleaved2of5withCheckDigit, "12", "\"012\"")]
         [InlineData(BarcodeType.CHINAPOST, "12", "\"CPOST\", 10, 1, 0, 3, 7, \"12\"")]
         [InlineData(BarcodeType.Code93, "AB", "\"93\", 10, 1, 0, 2, 6, \"AB\"")]
+        [InlineData(BarcodeType.EAN128, "(01)123", "\"EAN128\", 10, 1, 0, 2, 2, \"(01)123\"")]
+        [InlineData(BarcodeType.EAN14, "123", "\"0000000000123\"")]
+        [InlineData(BarcodeType.EAN13Plus2, "123", "\"00000000000123\"")]
+        [InlineData(BarcodeType.EAN13Plus5, "123", "\"00000000000000123\"")]
+        [InlineData(BarcodeType.EAN8, "123", "\"0000123\"")]
+        [InlineData(BarcodeType.EAN8Plus2, "123", "\"000000123\"")]
+        [InlineData(BarcodeType.UPCAPlus2, "123", "\"0000000000123\"")]
+        [InlineData(BarcodeType.UPCAPlus5, "123", "\"0000000000000123\"")]
+        [InlineData(BarcodeType.UPCEPlus5, "123", "\"00000000123\"")]
+        [InlineData(BarcodeType.POSTNET, "1234567", "\"POST\", 10, 1, 0, 1, 1, \"001234567\"")]
+        [InlineData(BarcodeType.MSI, "123", "\"MSI\", 10, 1, 0, 2, 6, \"123\"")]
+        [InlineData(BarcodeType.MSIwithCheckDigit, "123", "\"MSIC\", 10, 1, 0, 2, 6, \"123\"")]
+        [InlineData(BarcodeType.PLESSY, "123", "\"PLESSY\", 10, 1, 0, 2, 6, \"123\"")]
+        [InlineData(BarcodeType.ITF14, "123", "\"ITF14\", 10, 1, 0, 2, 4, \"0000000000123\"")]
+        [InlineData(BarcodeType.Code39withCheckDigit, "AB", "\"39C\", 10, 1, 0, 2, 4, \"AB\"")]
+        [InlineData(BarcodeType.Code11, "12", "\"11\", 10, 1, 0, 2, 4, \"12\"")]
         public void Barcode_values_are_rewritten_for_their_type(BarcodeType type, string data, string expected)
         {
             string buf = Draw(() => Drawing.Barcode(0, 0, type, 10, HumanReadable.Left, Rotation.Rotation0, NarrorwWideRatio.OneToTwo, 2, data));
