@@ -120,7 +120,12 @@ Public Class SiparisTests
         frm.dg.CurrentCell = New DataGridCell(0, 8)
         Diyaloglar(Sub() frm.Button15.PerformClick(), DialogResult.Yes)
 
+        Hucre(frm, 0, 5, "8")
+        frm.dg.CurrentCell = New DataGridCell(0, 5)
+        Diyaloglar(Sub() frm.Button15.PerformClick(), DialogResult.Yes)
+
         Assert.Equal(3D, Sayi("SELECT COUNT(*) FROM tbSiparis WHERE sSatirAciklama LIKE 'Isk1:10.00%' OR sSatirAciklama LIKE 'Isk1:10,00%'"))
+        Assert.Equal(3D, Sayi("SELECT COUNT(*) FROM tbSiparis WHERE nKdvOrani = 8"))
         Assert.Equal(720D, Math.Round(Sayi("SELECT lTutari FROM tbSiparis WHERE nStokID = 2"), 2))
     End Sub
 
