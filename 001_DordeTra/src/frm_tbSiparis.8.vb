@@ -99,15 +99,16 @@ Partial Public Class frm_tbSiparis
                 If ds_tbSiparis.Tables(0).Rows.Count = 0 Then dg.DataSource = Nothing
                 satir_ekle_stok_tek()
                 dg.DataSource = ds_tbSiparis.Tables(0)
+                ' A new line is saved without refreshing the totals, so they are read here.
+                Dataload_tbYekun(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID)
             End If
         End If
     End Sub
 
     ''' <summary>
-    ''' After the lines change: the order's totals, and the entry box ready for the next stock code.
+    ''' Readies the entry box for the next stock code.
     ''' </summary>
     Private Sub satir_kontrol()
-        Dataload_tbYekun(dr_baslik("dteSiparisTarihi"), dr_baslik("nSiparisTipi"), dr_baslik("lSiparisNo"), dr_baslik("nFirmaID"))
         lbl_info.Text = "Ekle"
         btn_degistir.Enabled = False
         sec_sKod.Visible = False
