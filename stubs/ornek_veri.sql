@@ -1,5 +1,5 @@
 -- Sample data to try DordeTra with: customers, stocks with barcodes and prices, price types,
--- currency rates, and the sample user's (PersonelNo 1) permission for the order form.
+-- depots, currency rates, and the sample user's (PersonelNo 1) permission for the order form.
 
 INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu, bListelendimi) VALUES ('120001', 'Yıldız Market', '1', 0, 0);
 INSERT INTO tbFirma (sKodu, sAciklama, sFiyatTipi, nOzelIskontosu, bListelendimi) VALUES ('120002', 'Deniz Gıda Ltd.', '2', 5, 0);
@@ -12,6 +12,8 @@ INSERT INTO tbFiyatTipi (sFiyatTipi, sAciklama) VALUES ('2', 'Toptan');
 INSERT INTO tbFiyatTipi (sFiyatTipi, sAciklama) VALUES ('3', 'Bayi');
 INSERT INTO tbFiyatTipi (sFiyatTipi, sAciklama) VALUES ('A', 'Alış');
 INSERT INTO tbFiyatTipi (sFiyatTipi, sAciklama) VALUES ('M', 'Maliyet');
+INSERT INTO tbDepo (sDepo, sAciklama) VALUES ('D001', 'Merkez Depo');
+INSERT INTO tbDepo (sDepo, sAciklama) VALUES ('D002', 'Mağaza');
 INSERT INTO tbDovizKuru (sDovizCinsi, dteKurTarihi, lKur) VALUES ('USD', '12/01/2026', 41.5);
 INSERT INTO tbDovizKuru (sDovizCinsi, dteKurTarihi, lKur) VALUES ('USD', '12/14/2026', 42.25);
 INSERT INTO tbDovizKuru (sDovizCinsi, dteKurTarihi, lKur) VALUES ('EUR', '12/14/2026', 49.1);

@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The program's main window and its start. Its MsgWindow hands the printer's messages to
 ''' OnPrinterMessage, and the last one stays shown in lbl_yazici. An order opens for the chosen
-''' customer, order type (1 sales, 2 purchase), date and number.
+''' customer, order type (1 sales, 2 purchase), date and number; a label request or a count slip
+''' opens new.
 ''' </summary>
 Public Class Form_Main
     Inherits System.Windows.Forms.Form
@@ -12,6 +13,8 @@ Public Class Form_Main
     Friend WithEvents txt_dteSiparisTarihi As System.Windows.Forms.DateTimePicker
     Friend WithEvents txt_lSiparisNo As System.Windows.Forms.NumericUpDown
     Friend WithEvents btn_Siparis As System.Windows.Forms.Button
+    Friend WithEvents btn_Talep As System.Windows.Forms.Button
+    Friend WithEvents btn_Sayim As System.Windows.Forms.Button
     Friend msgWindow As M3PosPrinterDemoNet.MsgWindow
 
     Public Shared Sub Main()
@@ -26,6 +29,8 @@ Public Class Form_Main
         Me.txt_dteSiparisTarihi = New System.Windows.Forms.DateTimePicker
         Me.txt_lSiparisNo = New System.Windows.Forms.NumericUpDown
         Me.btn_Siparis = New System.Windows.Forms.Button
+        Me.btn_Talep = New System.Windows.Forms.Button
+        Me.btn_Sayim = New System.Windows.Forms.Button
         Me.lbl_yazici.Location = New System.Drawing.Point(4, 4)
         Me.lbl_yazici.Size = New System.Drawing.Size(232, 20)
         Me.lbl_yazici.Text = "Yazıcı mesajı yok"
@@ -46,7 +51,13 @@ Public Class Form_Main
         Me.btn_Siparis.Location = New System.Drawing.Point(4, 76)
         Me.btn_Siparis.Size = New System.Drawing.Size(232, 24)
         Me.btn_Siparis.Text = "Sipariş"
-        Me.Controls.AddRange(New Control() {Me.lbl_yazici, Me.sec_nFirmaID, Me.sec_nSiparisTipi, Me.txt_dteSiparisTarihi, Me.txt_lSiparisNo, Me.btn_Siparis})
+        Me.btn_Talep.Location = New System.Drawing.Point(4, 104)
+        Me.btn_Talep.Size = New System.Drawing.Size(114, 24)
+        Me.btn_Talep.Text = "Etiket Talebi"
+        Me.btn_Sayim.Location = New System.Drawing.Point(122, 104)
+        Me.btn_Sayim.Size = New System.Drawing.Size(114, 24)
+        Me.btn_Sayim.Text = "Sayım"
+        Me.Controls.AddRange(New Control() {Me.lbl_yazici, Me.sec_nFirmaID, Me.sec_nSiparisTipi, Me.txt_dteSiparisTarihi, Me.txt_lSiparisNo, Me.btn_Siparis, Me.btn_Talep, Me.btn_Sayim})
         Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Text = "DordeTra"
         Me.msgWindow = New M3PosPrinterDemoNet.MsgWindow(Me)
@@ -84,6 +95,28 @@ Public Class Form_Main
         frm.sFiyat2 = My.Settings.sFiyat2
         frm.sFiyat3 = My.Settings.sFiyat3
         frm.sFiyatA = My.Settings.sFiyatA
+        frm.Show()
+    End Sub
+
+    ''' <summary>
+    ''' A new label request slip, or a new count slip (type 0) with the stock on hand.
+    ''' </summary>
+    Private Sub btn_Talep_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Talep.Click, btn_Sayim.Click
+        Dim frm As New frm_tbTalep
+        frm.sConnection = My.Settings.sConnection
+        frm.sKullanici = My.Settings.sKullanici
+        frm.sFiyat1 = My.Settings.sFiyat1
+        frm.sFiyat2 = My.Settings.sFiyat2
+        frm.sFiyat3 = My.Settings.sFiyat3
+        frm.sFiyatA = My.Settings.sFiyatA
+        frm.sFiyatM = My.Settings.sFiyatM
+        If sender Is btn_Sayim Then
+            frm.sIslem = "Sayım..."
+            frm.sFisTipi = "0"
+        Else
+            frm.sIslem = "Bekliyor..."
+            frm.sFisTipi = "1"
+        End If
         frm.Show()
     End Sub
 

@@ -68,6 +68,17 @@ Public Module KeyCode
         sConnection.Close()
     End Function
 
+    ''' <summary>
+    ''' Runs an INSERT on the local database and returns the IND (identity) it gave the new row.
+    ''' </summary>
+    Public Function sorgu_ekle(ByVal query As String, ByVal ParamArray parametreler() As SqlCeParameter) As Long
+        Dim sConnection As New SqlCeConnection(sDatabase)
+        sConnection.Open()
+        komut(sConnection, query, parametreler).ExecuteNonQuery()
+        sorgu_ekle = komut(sConnection, "SELECT @@IDENTITY", New SqlCeParameter() {}).ExecuteScalar()
+        sConnection.Close()
+    End Function
+
     Private Function komut(ByVal sConnection As SqlCeConnection, ByVal query As String, ByVal parametreler() As SqlCeParameter) As SqlCeCommand
         Dim s As New SqlCeCommand
         s.CommandTimeout = 0

@@ -92,13 +92,13 @@ Partial Public Class frm_tbTalep
 
 #Region "Satır Ekle Stok"
     ''' <summary>
-    ''' Returns 1 if any ds_detay row has BARKOD equal to stokkodu, and 0 otherwise. The whole table
+    ''' Returns 1 if any ds_hareket row has BARCODE equal to stokkodu, and 0 otherwise. The whole table
     ''' is scanned every time.
     ''' </summary>
     Private Function stok_kontrol(ByVal stokkodu As String) As Integer
         Dim durum As Integer = 0
-        For Each dr As DataRow In ds_detay.Tables(0).Rows
-            If dr("BARKOD") = stokkodu Then
+        For Each dr As DataRow In ds_hareket.Tables(0).Rows
+            If dr("BARCODE") = stokkodu Then
                 durum = 1
             End If
         Next

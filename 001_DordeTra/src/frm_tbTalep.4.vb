@@ -56,7 +56,7 @@ Partial Public Class frm_tbTalep
             urunler = urunler & KeyCode.degeruzunlukkontrol(dr_hareket("MALINCINSI").ToString, 18)
             ' Line widths add up to 7 + 18 + 8 + 1 + 4 = 38 characters, written from column 2.
             urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("MIKTAR"), 8, " ")
-            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(Trim(dr_hareket("sBirimCinsi")).ToString, 4, " ")
+            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(Trim(dr_hareket("RENK")).ToString, 4, " ")
             pr.WriteToLogicalPage(2, rownum, urunler)
             rownum = rownum + 1
         Next
@@ -113,26 +113,25 @@ Partial Public Class frm_tbTalep
         Dim rownum As Integer = 17
         Dim dr_hareket As DataRow
         For Each dr_hareket In ds_hareket.Tables(0).Rows
-            urunler = KeyCode.degeruzunlukkontrol(dr_hareket("sStokAciklama").ToString, 18)
+            urunler = KeyCode.degeruzunlukkontrol(dr_hareket("MALINCINSI").ToString, 18)
 
-            ' Values 3 and 4 print the Cikis quantities and 1 and 2 the Giris ones, second
-            ' quantity before first. Any other value prints no quantity, so the unit follows the
-            ' description directly.
+            ' Values 1 to 4 print the label count, then the quantity. Any other value prints no
+            ' quantity, so the unit follows the description directly.
             If nGirisCikis = 3 Or nGirisCikis = 4 Then
-                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("lCikisMiktar2"), 7, " ")
-                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("lCikisMiktar1"), 8, " ")
+                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("ETIKET"), 7, " ")
+                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("MIKTAR"), 8, " ")
 
             ElseIf nGirisCikis = 1 Or nGirisCikis = 2 Then
-                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("lGirisMiktar2"), 7, " ")
-                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("lGirisMiktar1"), 8, " ")
+                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("ETIKET"), 7, " ")
+                urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("MIKTAR"), 8, " ")
             End If
 
             ' Line widths add up to 18 + 7 + 8 + 1 + 4 + 1 + 6 + 1 + 9 = 55 characters from column
             ' 2, inside the 59 columns of the page.
-            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(Trim(dr_hareket("sBirimCinsi1")).ToString, 4, " ")
+            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(Trim(dr_hareket("RENK")).ToString, 4, " ")
             ' Two decimals are printed, with grouping and sign taken from the regional settings.
-            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("lBrutFiyat"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 6, " ")
-            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("lBrutTutar"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 9, " ")
+            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("FIYAT1"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 6, " ")
+            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("MIKTAR") * dr_hareket("FIYAT1"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 9, " ")
             pr.WriteToLogicalPage(2, rownum, urunler)
             rownum = rownum + 1
         Next

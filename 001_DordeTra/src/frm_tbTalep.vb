@@ -304,7 +304,7 @@ Partial Public Class frm_tbTalep
         ' added, so no lines from the previous document remain.
         belgeind = 0
         ds_baslik.Tables(0).Clear()
-        ds_detay.Tables(0).Clear()
+        ds_hareket.Tables(0).Clear()
         status = False
         If belgeind = 0 Then
             Dim row As DataRow = ds_baslik.Tables(0).NewRow

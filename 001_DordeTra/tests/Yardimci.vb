@@ -40,6 +40,33 @@ Module Yardimci
         Return Application.OpenForms.OfType(Of frm_tbSiparis).LastOrDefault
     End Function
 
+    ''' <summary>Opens a new label request, or a new count, through Form_Main's buttons.</summary>
+    Public Function Talep_ac(Optional ByVal sayim As Boolean = False) As frm_tbTalep
+        Dim ana As New Form_Main
+        ana.Show()
+        If sayim Then ana.btn_Sayim.PerformClick() Else ana.btn_Talep.PerformClick()
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of frm_tbTalep).LastOrDefault
+    End Function
+
+    ''' <summary>The slip's lines as the grid shows them.</summary>
+    Public Function Satir(ByVal frm As frm_tbTalep, ByVal i As Integer) As DataRow
+        Return CType(frm.dg.DataSource, DataTable).Rows(i)
+    End Function
+
+    ''' <summary>Edits a slip's cell through the entry box (or, for a list column, its combo).</summary>
+    Public Sub Hucre(ByVal frm As frm_tbTalep, ByVal satir As Integer, ByVal kolon As Integer, ByVal metin As String)
+        frm.dg.CurrentCell = New DataGridCell(satir, kolon)
+        If frm.sec_sKod.Visible Then frm.sec_sKod.Text = metin Else frm.txt_sAra.Text = metin
+        frm.btn_degistir.PerformClick()
+    End Sub
+
+    ''' <summary>Scans a stock code into the slip.</summary>
+    Public Sub Ekle(ByVal frm As frm_tbTalep, ByVal metin As String)
+        frm.txt_sAra.Text = metin
+        Tus(frm.txt_sAra, Keys.Enter)
+    End Sub
+
     ''' <summary>The order's lines as the grid shows them.</summary>
     Public Function Satir(ByVal frm As frm_tbSiparis, ByVal i As Integer) As DataRow
         Return CType(frm.dg.DataSource, DataTable).Rows(i)
@@ -70,10 +97,10 @@ Module Yardimci
     End Sub
 
     ''' <summary>
-    ''' Runs action while every dialog it opens is answered (the default button) and its
-    ''' caption and text kept.
+    ''' Runs action while every dialog it opens is answered (the default button, after doldur
+    ''' fills it in) and its caption kept.
     ''' </summary>
-    Public Function Diyaloglar(ByVal action As Action, Optional ByVal cevap As DialogResult = DialogResult.OK) As List(Of String)
+    Public Function Diyaloglar(ByVal action As Action, Optional ByVal cevap As DialogResult = DialogResult.OK, Optional ByVal doldur As Action(Of Form) = Nothing) As List(Of String)
         Dim gorulen As New List(Of String)
         Dim bitti As Boolean = False
         Dim izleyici As New Thread(Sub()
@@ -92,6 +119,7 @@ Module Yardimci
                                                        gorulen.Add(f.Text)
                                                    End SyncLock
                                                    f.BeginInvoke(Sub()
+                                                                     If doldur IsNot Nothing Then doldur(f)
                                                                      f.DialogResult = cevap
                                                                      f.Close()
                                                                  End Sub)
@@ -176,4 +204,70 @@ End Class
 <CollectionDefinition("Merkez")>
 Public Class MerkezKoleksiyonu
     Implements ICollectionFixture(Of MerkezSunucusu)
+End Class
+
+''' <summary>
+''' A serial port for the print buttons, made with socat: a pty whose other end is the label
+''' printer's stand-in, or whose bytes go to a file (for the page printer).
+''' </summary>
+Public Class SeriPort
+    Implements IDisposable
+
+    Public ReadOnly sPort As String
+    Private ReadOnly klasor As String
+    Private ReadOnly kayit As String
+    Private ReadOnly surecler As New List(Of Process)
+
+    Public Sub New(ByVal etiketYazici As Boolean)
+        klasor = Path.Combine(Path.GetTempPath(), "seri-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(klasor)
+        sPort = Path.Combine(klasor, "port")
+        kayit = Path.Combine(klasor, "kayit")
+        Dim yazici As String = Path.Combine(klasor, "yazici")
+        If etiketYazici Then
+            Baslat("socat", "pty,raw,echo=0,link=" & sPort & " pty,raw,echo=0,link=" & yazici)
+            Do Until File.Exists(yazici) And File.Exists(sPort)
+                Thread.Sleep(50)
+            Loop
+            Baslat("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PrinterStandIn.exe") & " --serial " & yazici & " --record " & kayit & " --name DORDE").StandardOutput.ReadLine()
+        Else
+            Baslat("socat", "-u pty,raw,echo=0,link=" & sPort & " CREATE:" & kayit)
+            Do Until File.Exists(sPort)
+                Thread.Sleep(50)
+            Loop
+        End If
+    End Sub
+
+    Private Function Baslat(ByVal dosya As String, ByVal arguman As String) As Process
+        Dim bilgi As New ProcessStartInfo(dosya, arguman)
+        bilgi.UseShellExecute = False
+        bilgi.RedirectStandardOutput = True
+        bilgi.EnvironmentVariables.Remove("LD_PRELOAD")
+        surecler.Add(Process.Start(bilgi))
+        Return surecler.Last
+    End Function
+
+    ''' <summary>What came out of the port, once it holds beklenen.</summary>
+    Public Function Okunan(ByVal beklenen As String) As String
+        Dim metin As String = ""
+        For i As Integer = 1 To 50
+            If File.Exists(kayit) Then
+                Using f As New FileStream(kayit, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), okuyucu As New StreamReader(f, Text.Encoding.UTF8)
+                    metin = okuyucu.ReadToEnd
+                End Using
+            End If
+            If metin.Contains(beklenen) Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return metin
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p As Process In surecler
+            p.Kill()
+            p.WaitForExit()
+        Next
+        Directory.Delete(klasor, True)
+    End Sub
+
 End Class
