@@ -126,23 +126,23 @@ Partial Public Class frm_tbTalep
                 txt_sAra.Visible = True
             Case 7, 9, 10
                 lbl_info.Text = kolon.HeaderText & ":"
-                sec_sKod.DataSource = Nothing
-                If dg.CurrentCell.ColumnNumber = 7 Then
-                    sec_sKod.ValueMember = ""
-                    sec_sKod.DisplayMember = ""
-                    sec_sKod.DataSource = Enumerable.Range(1, 99).ToList
-                ElseIf dg.CurrentCell.ColumnNumber = 9 Then
-                    sec_sKod.ValueMember = "sDepo"
-                    sec_sKod.DisplayMember = "sDepo"
-                    sec_sKod.DataSource = ds_depo.Tables(0)
-                Else
-                    sec_sKod.ValueMember = "sFiyatTipi"
-                    sec_sKod.DisplayMember = "sFiyatTipi"
-                    sec_sKod.DataSource = ds_FiyatTipi.Tables(0)
-                End If
-                sec_sKod.SelectedValue = deger
                 sec_sKod.Visible = True
                 txt_sAra.Visible = False
+                sec_sKod.DataSource = Nothing
+                If dg.CurrentCell.ColumnNumber = 7 Then
+                    sec_sKod.DataSource = Enumerable.Range(1, 99).Select(Function(n) New With {.ETIKET = CLng(n)}).ToList
+                    sec_sKod.ValueMember = "ETIKET"
+                    sec_sKod.DisplayMember = "ETIKET"
+                ElseIf dg.CurrentCell.ColumnNumber = 9 Then
+                    sec_sKod.DataSource = ds_depo.Tables(0)
+                    sec_sKod.ValueMember = "sDepo"
+                    sec_sKod.DisplayMember = "sDepo"
+                Else
+                    sec_sKod.DataSource = ds_FiyatTipi.Tables(0)
+                    sec_sKod.ValueMember = "sFiyatTipi"
+                    sec_sKod.DisplayMember = "sFiyatTipi"
+                End If
+                sec_sKod.SelectedValue = deger
             Case Else
                 lbl_info.Text = "Ekle"
                 txt_sAra.Text = ""
