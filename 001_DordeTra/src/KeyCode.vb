@@ -69,6 +69,17 @@ Public Module KeyCode
     End Function
 
     ''' <summary>
+    ''' The code of a scanned "quantity*code" text, and its quantity into miktar: "3*CAY001" gives
+    ''' CAY001 and 3; a bare code gives a quantity of 1.
+    ''' </summary>
+    Public Function sorgu_miktar_kod(ByVal metin As String, ByRef miktar As Decimal) As String
+        Dim parcalar() As String = Split(metin, "*", 2)
+        miktar = 1
+        If parcalar.Length = 2 Then miktar = sorgu_sayi(parcalar(0), 1)
+        Return Trim(parcalar(parcalar.Length - 1))
+    End Function
+
+    ''' <summary>
     ''' Runs an INSERT on the local database and returns the IND (identity) it gave the new row.
     ''' </summary>
     Public Function sorgu_ekle(ByVal query As String, ByVal ParamArray parametreler() As SqlCeParameter) As Long

@@ -75,10 +75,7 @@ Partial Public Class frm_tbSiparis
     ''' </summary>
     Private Sub txt_sAra_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter And lbl_info.Text = "Ekle" Then
-            Dim parcalar() As String = Split(txt_sAra.Text, "*", 2)
-            Dim sKod As String = Trim(parcalar(parcalar.Length - 1))
-            mevcut = 1
-            If parcalar.Length = 2 Then mevcut = sorgu_sayi(parcalar(0), 1)
+            Dim sKod As String = KeyCode.sorgu_miktar_kod(txt_sAra.Text, mevcut)
 
             ds_stok = KeyCode.sorgu("SELECT nStokID, sKodu, sAciklama, sModel, sRenkAdi, sBeden, sBarkod, sBirimCinsi1, nBirimCarpan, nKdvOrani, nIskontoYuzdesi, sDovizCinsi, sSinif5, " & _
                                     "ISNULL((SELECT lFiyat FROM tbStokFiyati F WHERE F.nStokID = tbStok.nStokID AND F.sFiyatTipi = @sFiyat1), 0) AS lFiyat1, " & _

@@ -96,10 +96,7 @@ Partial Public Class frm_tbTalep
     ''' </summary>
     Private Sub txt_sAra_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter And lbl_info.Text = "Ekle" Then
-            Dim parcalar() As String = Split(txt_sAra.Text, "*", 2)
-            Dim sKod As String = Trim(parcalar(parcalar.Length - 1))
-            mevcut = 1
-            If parcalar.Length = 2 Then mevcut = sorgu_sayi(parcalar(0), 1)
+            Dim sKod As String = KeyCode.sorgu_miktar_kod(txt_sAra.Text, mevcut)
             ds_stok = frm_Stok_Liste.sorgu_stok("sKodu = @sAra OR sBarkod = @sAra OR nStokID IN (SELECT nStokID FROM tbStokBarkodu WHERE sBarkod = @sAra)", sKod, sFiyat1, sFiyat2, sFiyat3)
             If ds_stok.Tables(0).Rows.Count = 0 Then
                 satir_ekle_stok(False, sKod)
