@@ -47,7 +47,7 @@ Public Class frm_Stok_Liste
         Me.dg.Location = New System.Drawing.Point(4, 28)
         Me.dg.Size = New System.Drawing.Size(232, 210)
         Me.dg.TableStyles.Add(New DataGridTableStyle With {.MappingName = "Table1"})
-        For Each kolon As String() In {New String() {"sKodu", "Kodu", "60"}, New String() {"sAciklama", "Adı", "100"}, New String() {"lMevcut", "Mevcut", "40"}, New String() {"lMiktar", "Miktar", "40"}}
+        For Each kolon As String() In {New String() {"sKodu", "Kodu", "50"}, New String() {"sAciklama", "Adı", "75"}, New String() {"lMevcut", "Mevcut", "35"}, New String() {"lMiktar", "Miktar", "35"}}
             Me.dg.TableStyles(0).GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = kolon(0), .HeaderText = kolon(1), .Width = kolon(2), .ReadOnly = kolon(0) <> "lMiktar"})
         Next
         Me.btn_Tamam.Location = New System.Drawing.Point(4, 242)
@@ -94,6 +94,7 @@ Public Class frm_Stok_Liste
             dataset1 = sorgu_stok("sKodu LIKE @sAra", txt_sAra.Text & "%", sFiyatTipi1, sFiyatTipi2, sFiyatTipi3)
         End If
         dataset1.Tables(0).Columns.Add(New DataColumn("lMiktar", GetType(Decimal)) With {.DefaultValue = 0D})
+        dataset1.Tables(0).DefaultView.AllowNew = False
         dg.DataSource = dataset1.Tables(0)
     End Sub
 

@@ -109,13 +109,15 @@ Partial Public Class frm_tbTalep
     ''' <summary>
     ''' Shows the current cell in the editor, as satir_degistir then writes it back: quantities,
     ''' prices and the note in txt_sAra; the label count, depot and price type in sec_sKod. The
-    ''' code, name, unit and barcode columns return the editor to "Ekle".
+    ''' code, name, unit and barcode columns and the grid's empty row return the editor to "Ekle".
     ''' </summary>
     Private Sub dg_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        If ds_hareket.Tables(0).Rows.Count = 0 Then Exit Sub
-        Dim kolon As DataGridColumnStyle = dg.TableStyles(0).GridColumnStyles(dg.CurrentCell.ColumnNumber)
-        Dim deger As Object = ds_hareket.Tables(0).Rows(dg.CurrentRowIndex)(kolon.MappingName)
-        Select Case dg.CurrentCell.ColumnNumber
+        Dim nKolon As Integer = dg.CurrentCell.ColumnNumber
+        If dg.CurrentRowIndex >= ds_hareket.Tables(0).Rows.Count Then nKolon = 0
+        Dim kolon As DataGridColumnStyle = dg.TableStyles(0).GridColumnStyles(nKolon)
+        Dim deger As Object = Nothing
+        If nKolon <> 0 Then deger = ds_hareket.Tables(0).Rows(dg.CurrentRowIndex)(kolon.MappingName)
+        Select Case nKolon
             Case 3 To 6, 8
                 lbl_info.Text = kolon.HeaderText & ":"
                 txt_sAra.Text = deger.ToString
@@ -126,11 +128,11 @@ Partial Public Class frm_tbTalep
                 sec_sKod.Visible = True
                 txt_sAra.Visible = False
                 sec_sKod.DataSource = Nothing
-                If dg.CurrentCell.ColumnNumber = 7 Then
+                If nKolon = 7 Then
                     sec_sKod.DataSource = Enumerable.Range(1, 99).Select(Function(n) New With {.ETIKET = CLng(n)}).ToList
                     sec_sKod.ValueMember = "ETIKET"
                     sec_sKod.DisplayMember = "ETIKET"
-                ElseIf dg.CurrentCell.ColumnNumber = 9 Then
+                ElseIf nKolon = 9 Then
                     sec_sKod.DataSource = ds_depo.Tables(0)
                     sec_sKod.ValueMember = "sDepo"
                     sec_sKod.DisplayMember = "sDepo"
@@ -148,7 +150,7 @@ Partial Public Class frm_tbTalep
         End Select
         txt_sAra.Enabled = True
         btn_degistir.Enabled = lbl_info.Text <> "Ekle"
-        bSayisal = dg.CurrentCell.ColumnNumber >= 3 And dg.CurrentCell.ColumnNumber <= 6
+        bSayisal = nKolon >= 3 And nKolon <= 6
     End Sub
 
     Private Sub btn_degistir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
