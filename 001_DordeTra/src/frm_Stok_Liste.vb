@@ -73,15 +73,17 @@ Public Class frm_Stok_Liste
     ''' lines take from it: prices of the three price types and the stock on hand in the depot.
     ''' </summary>
     Public Shared Function sorgu_stok(ByVal sKosul As String, ByVal sAra As String, ByVal sFiyat1 As String, ByVal sFiyat2 As String, ByVal sFiyat3 As String) As DataSet
-        Return KeyCode.sorgu("SELECT nStokID, sKodu, sAciklama, sBarkod, sModel, sBirimCinsi1, sBeden, " & _
+        Dim ds As DataSet = KeyCode.sorgu("SELECT nStokID, sKodu, sAciklama, sBarkod, sModel, sBirimCinsi1, sBeden, " & _
                              "ISNULL((SELECT lFiyat FROM tbStokFiyati F WHERE F.nStokID = tbStok.nStokID AND F.sFiyatTipi = @sFiyat1), 0) AS lFiyat1, " & _
                              "ISNULL((SELECT lFiyat FROM tbStokFiyati F WHERE F.nStokID = tbStok.nStokID AND F.sFiyatTipi = @sFiyat2), 0) AS lFiyat2, " & _
                              "ISNULL((SELECT lFiyat FROM tbStokFiyati F WHERE F.nStokID = tbStok.nStokID AND F.sFiyatTipi = @sFiyat3), 0) AS lFiyat3, " & _
-                             "ISNULL((SELECT SUM(lGirisMiktar1 - lCikisMiktar1) FROM tbStokFisiDetayi D WHERE D.nStokID = tbStok.nStokID AND D.sDepo = @sDepo), 0) AS lMevcut, " & _
-                             "ISNULL((SELECT SUM(lGirisMiktar1 - lCikisMiktar1) FROM tbStokFisiDetayi D WHERE D.nStokID = tbStok.nStokID AND D.sDepo = @sDepo), 0) AS Mevcut " & _
+                             "ISNULL((SELECT SUM(lGirisMiktar1 - lCikisMiktar1) FROM tbStokFisiDetayi D WHERE D.nStokID = tbStok.nStokID AND D.sDepo = @sDepo), 0) AS lMevcut " & _
                              "FROM tbStok WHERE " & sKosul & " ORDER BY sKodu", _
                              New SqlCeParameter("@sFiyat1", If(sFiyat1, "")), New SqlCeParameter("@sFiyat2", If(sFiyat2, "")), New SqlCeParameter("@sFiyat3", If(sFiyat3, "")), _
                              New SqlCeParameter("@sDepo", KeyCode.sDepo), New SqlCeParameter("@sAra", If(sAra, "")))
+        ' Mevcut, which the lines read too, is the same stock on hand.
+        ds.Tables(0).Columns.Add("Mevcut", ds.Tables(0).Columns("lMevcut").DataType, "lMevcut")
+        Return ds
     End Function
 
     ''' <summary>
