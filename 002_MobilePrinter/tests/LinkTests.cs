@@ -27,7 +27,8 @@ namespace MobilePrinter.Tests
         static void Poll(object link, PrinterStandIn printer, string name)
         {
             Assert.Equal(name, StatusPolling.GetPrinterName(link));
-            Assert.Equal("A.BAS", StatusPolling.GetFileList(link).items[0]);
+            var files = StatusPolling.GetFileList(link);
+            Assert.Equal(new[] { "A.BAS" }, files.items.Take(files.count));
             Assert.Equal(1, StatusPolling.GetFormList(link).count);
             printer.Operator("Qty=12");
             var prompt = StatusPolling.GetPromptData(link);

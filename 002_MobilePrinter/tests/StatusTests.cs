@@ -20,20 +20,21 @@ namespace MobilePrinter.Tests
         }
 
         [Fact]
-        public void File_list_keeps_every_line_and_form_list_only_BAS_files()
+        public void File_list_gives_each_file_sent_and_form_list_only_BAS_files()
         {
             using (var printer = new PrinterStandIn())
             {
                 var link = Connect(printer);
-                var files = Encoding.Default.GetBytes("DOWNLOAD F,\"A.BAS\",2,\r\nDOWNLOAD \"LOGO.PCX\",1,X");
+                var names = new[] { "A.BAS", "LOGO.PCX", "B.BAS", "FONT1.TTF", "ICON.BMP" };
+                var files = Encoding.Default.GetBytes(string.Concat(names.Select(n => "DOWNLOAD \"" + n + "\",2,\r\n")));
                 link.SendData(files, 0, files.Length);
-                printer.Record("LOGO");
+                printer.Record("ICON");
 
                 var list = StatusPolling.GetFileList(link);
                 Assert.True(list.successful);
-                Assert.Equal(new[] { "A.BAS", "", "LOGO.PCX", "" }, list.items.Take(list.count));
+                Assert.Equal(names, list.items.Take(list.count));
                 var forms = StatusPolling.GetFormList(link);
-                Assert.Equal(new[] { "A.BAS" }, forms.items.Take(forms.count));
+                Assert.Equal(new[] { "A.BAS", "B.BAS" }, forms.items.Take(forms.count));
                 Dialogs.While(() => link.Close());
             }
         }

@@ -1,7 +1,6 @@
 ' Stand-in for Microsoft.WindowsCE.Forms (a Windows CE library that can't be had here).
-' A MessageWindow gets a handle of its own; a message sent or posted to that handle reaches
-' the window's WndProc.
-Imports System.Threading
+' A MessageWindow gets a handle of its own; a message sent to that handle reaches the window's
+' WndProc.
 
 Namespace Microsoft.WindowsCE.Forms
 
@@ -28,10 +27,8 @@ Namespace Microsoft.WindowsCE.Forms
         Private Shared ReadOnly pencereler As New Dictionary(Of IntPtr, MessageWindow)
         Private Shared sonHwnd As Integer = 0
         Private ReadOnly _hwnd As IntPtr
-        Private ReadOnly baglam As SynchronizationContext
 
         Public Sub New()
-            baglam = SynchronizationContext.Current
             SyncLock pencereler
                 sonHwnd += 1
                 _hwnd = New IntPtr(sonHwnd)
@@ -61,20 +58,6 @@ Namespace Microsoft.WindowsCE.Forms
             Dim pencere As MessageWindow = pencere_bul(m.HWnd)
             If pencere IsNot Nothing Then pencere.WndProc(m)
         End Sub
-
-        ' Queues the message on the window's thread; False where no window has that handle.
-        Public Shared Function PostMessage(ByRef m As Message) As Boolean
-            Dim pencere As MessageWindow = pencere_bul(m.HWnd)
-            If pencere Is Nothing Then Return False
-            Dim kopya As Message = m
-            Dim teslim As SendOrPostCallback = Sub(o) pencere.WndProc(kopya)
-            If pencere.baglam IsNot Nothing Then
-                pencere.baglam.Post(teslim, Nothing)
-            Else
-                ThreadPool.QueueUserWorkItem(Sub(o) teslim(o))
-            End If
-            Return True
-        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
             SyncLock pencereler

@@ -54,8 +54,6 @@ Public Module TSqlCeviri
             Else
                 metin = Regex.Replace(metin, "\bISNULL\s*\(", "IFNULL(", RegexOptions.IgnoreCase)
                 metin = Regex.Replace(metin, "\bSUBSTRING\s*\(", "SUBSTR(", RegexOptions.IgnoreCase)
-                metin = Regex.Replace(metin, "\bLEN\s*\(", "LENGTH(", RegexOptions.IgnoreCase)
-                metin = Regex.Replace(metin, "\bGETDATE\s*\(\s*\)", "datetime('now', 'localtime')", RegexOptions.IgnoreCase)
                 metin = Regex.Replace(metin, "@@IDENTITY", "last_insert_rowid()", RegexOptions.IgnoreCase)
                 metin = Regex.Replace(metin, "\bINT\s+IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)(\s+NOT\s+NULL)?\s+PRIMARY\s+KEY", "INTEGER PRIMARY KEY AUTOINCREMENT", RegexOptions.IgnoreCase)
                 ' SELECT TOP n becomes a LIMIT n at the end of the statement.

@@ -3,7 +3,7 @@
 // of a pty pair made with socat stands for the Bluetooth link). Every byte it receives is
 // appended to the --record file. It answers:
 //   ~!T            its --name
-//   ~!F            the names of the files it was sent with DOWNLOAD, each line ending CR LF, then 0x1A
+//   ~!F            the names of the files it was sent with DOWNLOAD, each ending CR, then 0x1A
 //   ESC !?         one status byte: 0 ready, or what --status or the operator set
 // Its operator types on standard input:
 //   status N       the status byte from now on
@@ -152,7 +152,7 @@ namespace PrinterStandIn
                     if (pending[2] == (byte)'T') Send(link, latin1.GetBytes(name));
                     if (pending[2] == (byte)'F')
                     {
-                        var reply = string.Concat(files.Select(f => f + "\r\n"));
+                        var reply = string.Concat(files.Select(f => f + "\r"));
                         Send(link, latin1.GetBytes(reply + "\x1A"));
                     }
                     pending.RemoveRange(0, 3);
