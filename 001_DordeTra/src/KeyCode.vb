@@ -70,11 +70,16 @@ Public Module KeyCode
 
     ''' <summary>
     ''' The code of a scanned "quantity*code" text, and its quantity into miktar: "3*CAY001" gives
-    ''' CAY001 and 3; a bare code gives a quantity of 1.
+    ''' CAY001 and 3; a bare code gives a quantity of 1. A quantity that isn't a number gets the
+    ''' numeric warning and gives Nothing.
     ''' </summary>
     Public Function sorgu_miktar_kod(ByVal metin As String, ByRef miktar As Decimal) As String
         Dim parcalar() As String = Split(metin, "*", 2)
         miktar = 1
+        If parcalar.Length = 2 AndAlso parcalar(0) <> "" AndAlso Not IsNumeric(parcalar(0)) Then
+            MsgBox("Lütfen Sayısal Veri Giriniz...!", MsgBoxStyle.Critical, "Uyarı")
+            Return Nothing
+        End If
         If parcalar.Length = 2 Then miktar = sorgu_sayi(parcalar(0), 1)
         Return Trim(parcalar(parcalar.Length - 1))
     End Function

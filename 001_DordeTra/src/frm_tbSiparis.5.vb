@@ -35,6 +35,13 @@ Partial Public Class frm_tbSiparis
 #Region "Change Row"
 
   Private Sub dg_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ' The grid's empty row past the last one returns the entry box to adding a line, once the
+    ' grid is done with the key: Mono's DataGrid takes Down in its cell editor, where dg_KeyDown
+    ' doesn't see it.
+    If dg.CurrentRowIndex >= ds_tbSiparis.Tables(0).Rows.Count Then
+      BeginInvoke(New MethodInvoker(AddressOf satir_kontrol))
+      Exit Sub
+    End If
     ' An empty table skips everything. The row is then looked up by the grid's row index, which
     ' holds only while grid rows keep the table's order.
     If ds_tbSiparis.Tables(0).Rows.Count > 0 Then

@@ -283,11 +283,11 @@ Partial Public Class frm_tbSiparis
             ' raises TextChanged again, but the second pass finds nothing to replace, so it stops.
             l_Fiyat.Text = Replace(l_Fiyat.Text, "*", ".")
             l_Fiyat.Text = Replace(l_Fiyat.Text, "+", ".")
-            txt_sAra.Text = Replace(l_Fiyat.Text, "#", "-")
+            l_Fiyat.Text = Replace(l_Fiyat.Text, "#", "-")
 
             ' Puts the caret after the last character, so ScrollToCaret shows the end of the text.
-            txt_sAra.Select(Trim(Len(txt_sAra.Text)) - 0, 1)
-            txt_sAra.ScrollToCaret()
+            l_Fiyat.Select(Trim(Len(l_Fiyat.Text)) - 0, 1)
+            l_Fiyat.ScrollToCaret()
 
         End If
     End Sub

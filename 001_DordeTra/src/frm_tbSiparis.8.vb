@@ -53,8 +53,6 @@ Partial Public Class frm_tbSiparis
 
         txt_dteFisTarihi.Value = dteSiparisTarihi
         txt_lFisNo.Value = lSiparisNo
-        txt_sSiparisiAlan.Text = sSiparisiAlan
-        txt_sSiparisiVeren.Text = sSiparisiVeren
         txt_sNot1.Text = dr_baslik("sAciklama1").ToString
         txt_sNot2.Text = dr_baslik("sAciklama2").ToString
         txt_sNot3.Text = dr_baslik("sAciklama3").ToString
@@ -63,11 +61,32 @@ Partial Public Class frm_tbSiparis
         Dataload_tbFirma(dr_baslik("sKodu"))
 
         Dataload_tbSiparis(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID)
+        ' Mono's DataGrid loses its rows when its bound table is cleared and filled again, so the
+        ' grid lets go of the table as it is cleared; each load binds it again after its fill.
+        AddHandler ds_tbSiparis.Tables(0).TableClearing, Sub() dg.DataSource = Nothing
         ' An order that has no lines here is shown from the central server, where it may be.
         If ds_tbSiparis.Tables(0).Rows.Count = 0 Then Dataload_tbSiparis_SQL(sorgu_tarih_mdy(dteSiparisTarihi), nSiparisTipi, lSiparisNo, nFirmaID)
+        ' The names that the Başlık tab saved on the order's lines (sSiparisiAlan, 30 characters
+        ' each) stand in for the ones Form_Main passed.
+        If ds_tbSiparis.Tables(0).Rows.Count > 0 Then
+            Dim sAdlar As String = ds_tbSiparis.Tables(0).Rows(0)("sSiparisiAlan").ToString
+            dr_baslik("sSiparisiAlan") = Trim(Strings.Left(sAdlar, 30))
+            dr_baslik("sSiparisiVeren") = Trim(Mid(sAdlar, 31))
+        End If
+        txt_sSiparisiAlan.Text = dr_baslik("sSiparisiAlan")
+        txt_sSiparisiVeren.Text = dr_baslik("sSiparisiVeren")
         yeni = sorgu_sAciklama_kontrol(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID)
         Yuklendi = True
     End Sub
+
+    ''' <summary>
+    ''' Mono's Form validates every child control as it closes, the edit tab's boxes too, whose
+    ''' Validating handlers compute with their empty text and end the program. Closing the order
+    ''' validates none of them; each box is still validated as the user leaves it.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
 
     ''' <summary>
     ''' Enter in "Ekle" adds the typed stock code or barcode, optionally as quantity*code: "3*CAY001"
@@ -76,6 +95,7 @@ Partial Public Class frm_tbSiparis
     Private Sub txt_sAra_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter And lbl_info.Text = "Ekle" Then
             Dim sKod As String = KeyCode.sorgu_miktar_kod(txt_sAra.Text, mevcut)
+            If sKod Is Nothing Then Exit Sub
 
             ds_stok = KeyCode.sorgu("SELECT nStokID, sKodu, sAciklama, sModel, sRenkAdi, sBeden, sBarkod, sBirimCinsi1, nBirimCarpan, nKdvOrani, nIskontoYuzdesi, sDovizCinsi, sSinif5, " & _
                                     "ISNULL((SELECT lFiyat FROM tbStokFiyati F WHERE F.nStokID = tbStok.nStokID AND F.sFiyatTipi = @sFiyat1), 0) AS lFiyat1, " & _
@@ -166,7 +186,7 @@ Partial Public Class frm_tbSiparis
     ''' <summary>
     ''' True where the order has no description row yet.
     ''' </summary>
-    Private Function sorgu_sAciklama_kontrol(ByVal dteSiparisTarihi As Date, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long) As Boolean
+    Private Function sorgu_sAciklama_kontrol(ByVal dteSiparisTarihi As String, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long) As Boolean
         Return sorgu_sayi(KeyCode.sorgu_deger("SELECT COUNT(*) FROM tbSiparisAciklamasi WHERE nSiparisTipi = @nSiparisTipi AND lSiparisNo = @lSiparisNo AND nFirmaID = @nFirmaID", _
                                               New SqlCeParameter("@nSiparisTipi", nSiparisTipi), New SqlCeParameter("@lSiparisNo", lSiparisNo), _
                                               New SqlCeParameter("@nFirmaID", nFirmaID)), 0) = 0

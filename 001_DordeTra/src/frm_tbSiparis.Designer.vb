@@ -114,7 +114,7 @@ Partial Public Class frm_tbSiparis
         '
         Me.dg.Location = New System.Drawing.Point(0, 0)
         Me.dg.Size = New System.Drawing.Size(232, 150)
-        Me.dg.ReadOnly = True
+        Me.DataGridTableStyle1.ReadOnly = True
         Me.dg.TableStyles.Add(Me.DataGridTableStyle1)
         Me.DataGridTableStyle1.MappingName = "Table1"
         Me.colsKodu.MappingName = "sKodu"

@@ -243,6 +243,7 @@ Partial Public Class frm_tbTalep
             ' Selects the last row. With an empty table this is -1.
             dg.CurrentRowIndex = ds_hareket.Tables(0).Rows _
            .Count - 1
+            toplam_hesapla()
             lbl_info.Text = "Ekle"
             btn_degistir.Enabled = False
             txt_sAra.Enabled = True

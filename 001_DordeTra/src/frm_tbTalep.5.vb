@@ -97,6 +97,7 @@ Partial Public Class frm_tbTalep
     Private Sub txt_sAra_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter And lbl_info.Text = "Ekle" Then
             Dim sKod As String = KeyCode.sorgu_miktar_kod(txt_sAra.Text, mevcut)
+            If sKod Is Nothing Then Exit Sub
             ds_stok = frm_Stok_Liste.sorgu_stok("sKodu = @sAra OR sBarkod = @sAra OR nStokID IN (SELECT nStokID FROM tbStokBarkodu WHERE sBarkod = @sAra)", sKod, sFiyat1, sFiyat2, sFiyat3)
             If ds_stok.Tables(0).Rows.Count = 0 Then
                 satir_ekle_stok(False, sKod)
@@ -129,7 +130,13 @@ Partial Public Class frm_tbTalep
                 txt_sAra.Visible = False
                 sec_sKod.DataSource = Nothing
                 If nKolon = 7 Then
-                    sec_sKod.DataSource = Enumerable.Range(1, 99).Select(Function(n) New With {.ETIKET = CLng(n)}).ToList
+                    ' The counts 1 to 99, typed as the line's ETIKET, so that its value selects.
+                    Dim etiketler As New DataTable
+                    etiketler.Columns.Add("ETIKET", ds_hareket.Tables(0).Columns("ETIKET").DataType)
+                    For i As Integer = 1 To 99
+                        etiketler.Rows.Add(i)
+                    Next
+                    sec_sKod.DataSource = etiketler
                     sec_sKod.ValueMember = "ETIKET"
                     sec_sKod.DisplayMember = "ETIKET"
                 ElseIf nKolon = 9 Then

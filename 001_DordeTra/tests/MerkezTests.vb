@@ -20,9 +20,9 @@ Public Class MerkezTests
         Assert.Equal(1L, Merkez("SELECT COUNT(*) FROM aEmirForms WHERE Form = 'frm_tbSiparis'"))
 
         DordeTra.My.MySettings.Default.nKullaniciNo = 2
-        Dim frm As frm_tbSiparis = Nothing
-        Assert.Equal({"Uyarı"}, Diyaloglar(Sub() frm = Siparis_ac(1, 1, #12/15/2026#, 8)))
-        Assert.Null(frm)
+        Assert.Equal({"Uyarı"}, Diyaloglar(Sub() Siparis_ac(1, 1, #12/15/2026#, 8)))
+        Assert.Equal(2, Application.OpenForms.OfType(Of frm_tbSiparis).Count)
+        Assert.Equal(3, Application.OpenForms.OfType(Of Form_Main).Count)
     End Sub
 
     <Theory>
@@ -44,12 +44,14 @@ Public Class MerkezTests
     Public Sub Yalniz_merkezde_olan_siparis_oradan_gosterilir()
         Merkez("DELETE FROM tbSiparis")
         Merkez("INSERT INTO tbSiparis (nSiparisID, nSiparisTipi, lSiparisNo, nFirmaID, nStokID, dteSiparisTarihi, lMiktari, lBirimMiktar, lFiyati, lTutari, nKdvOrani, lIskontosuzTutari, sSatirAciklama) " &
-               "VALUES (50, 1, 9, 2, 1, '12/14/2026', 6, 1, 180, 1080, 20, 1080, 'Isk1:00.00 Isk2:00.00 Isk3:00.00 Isk4:00.00')")
+               "VALUES (50, 1, 9, 2, 1, '12/14/2026', 6, 1, 180, 1080, 20, 1080, 'Isk1:00.00 Isk2:00.00 Isk3:00.00 Isk4:00.00'), " &
+               "(51, 1, 9, 2, 2, '12/14/2026', 2, 1, 220, 440, 10, 440, 'Isk1:00.00 Isk2:00.00 Isk3:00.00 Isk4:00.00')")
         Dim frm As frm_tbSiparis = Siparis_ac(2, 1, #12/14/2026#, 9)
 
-        Assert.Equal(1, frm.dg.DataSource.Rows.Count)
+        Assert.Equal(2, frm.dg.DataSource.Rows.Count)
         Assert.Equal(1080D, CDec(Satir(frm, 0)("lTutari")))
-        Assert.Equal("CAY001", Satir(frm, 0)("sKodu"))
+        Assert.Equal({"CAY001", "SKR002"}, {Satir(frm, 0)("sKodu"), Satir(frm, 1)("sKodu")})
+        Assert.Equal(1, frm.dg.CurrentRowIndex)
         Assert.Equal(FormatNumber(0, 2), frm.txt_lYekun.Text)
     End Sub
 

@@ -16,6 +16,7 @@ Public Class SiparisTests
         Ekle(frm, "3*CAY001")
         Ekle(frm, "8690000000028")
         frm.Close()
+        Assert.NotEmpty(Application.OpenForms.OfType(Of Form_Main))
 
         frm = Siparis_ac(1, 1, #12/15/2026#, 7)
         Assert.Equal(2, frm.dg.DataSource.Rows.Count)
@@ -26,15 +27,36 @@ Public Class SiparisTests
     End Sub
 
     <Fact>
+    Public Sub Turkce_kulturde_satirli_siparis_acilir()
+        Dim kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+        Try
+            Dim frm As frm_tbSiparis = Siparis_ac(1, 1, #12/15/2026#, 7)
+            Ekle(frm, "3*CAY001")
+            frm.Close()
+
+            frm = Siparis_ac(1, 1, #12/15/2026#, 7)
+            Assert.NotEmpty(Application.OpenForms.OfType(Of Form_Main))
+            Assert.Equal(1, frm.dg.DataSource.Rows.Count)
+            Assert.Equal(FormatNumber(720, 2), frm.txt_lYekun.Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = kultur
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Kod_ve_barkodla_eklenen_stok_kendi_satirina_eklenir()
         Dim frm As frm_tbSiparis = Siparis_ac(1, 1, #12/15/2026#, 7)
         Ekle(frm, "2*CAY001")
         Ekle(frm, "8690000000011")
         Assert.Equal("Ekle", frm.lbl_info.Text)
         Assert.Equal("", frm.txt_sAra.Text)
-        Dim uyari As List(Of String) = Diyaloglar(Sub() Ekle(frm, "YOK01"))
+        Dim uyari As List(Of String) = Diyaloglar(Sub()
+                                                      Ekle(frm, "YOK01")
+                                                      Ekle(frm, "x*CAY001")
+                                                  End Sub)
 
-        Assert.Equal({"Uyarı"}, uyari)
+        Assert.Equal({"Uyarı", "Uyarı"}, uyari)
         Assert.Equal(1, frm.dg.DataSource.Rows.Count)
         Assert.Equal(3D, CDec(Satir(frm, 0)("lMiktari")))
         Assert.Equal(3D, Sayi("SELECT lMiktari FROM tbSiparis WHERE lSiparisNo = 7"))
@@ -57,6 +79,12 @@ Public Class SiparisTests
         frm.txt_sAra.Text = "beş"
         Assert.Equal({"Uyarı"}, Diyaloglar(Sub() frm.btn_degistir.PerformClick()))
         Assert.Equal(5D, Sayi("SELECT lMiktari FROM tbSiparis WHERE lSiparisNo = 7"))
+
+        Tus(frm.dg, Keys.Down)
+        Application.DoEvents()
+        Assert.Equal("Ekle", frm.lbl_info.Text)
+        Ekle(frm, "SKR002")
+        Assert.Equal(2D, Sayi("SELECT COUNT(*) FROM tbSiparis WHERE lSiparisNo = 7"))
     End Sub
 
     <Fact>
@@ -89,6 +117,7 @@ Public Class SiparisTests
         frm.Button10.PerformClick()
         Assert.Equal(3, frm.TabControl1.SelectedIndex)
         Assert.Equal("3", frm.l_Miktar.Text)
+        Assert.Equal("CAY001", frm.txt_sAra.Text)
 
         frm.l_Isk1.Text = "10"
         Dogrula(frm.l_Isk1)
@@ -130,12 +159,13 @@ Public Class SiparisTests
     End Sub
 
     <Fact>
-    Public Sub Baslik_degisince_satirlar_ve_aciklama_yeni_numaraya_tasinir()
+    Public Sub Baslik_degisince_satirlar_aciklama_ve_adlar_yeni_numaraya_tasinir()
         Dim frm As frm_tbSiparis = Siparis_ac(1, 1, #12/15/2026#, 7)
         Ekle(frm, "CAY001")
         Ekle(frm, "SKR002")
         frm.TabControl1.SelectedIndex = 1
         frm.txt_sNot1.Text = "Kapıda ödeme"
+        frm.txt_sSiparisiAlan.Text = "Ahmet"
         frm.Button9.PerformClick()
         frm.TabControl1.SelectedIndex = 1
         frm.txt_lFisNo.Value = 8
@@ -148,6 +178,14 @@ Public Class SiparisTests
         Assert.Equal("Kapıda ödeme", KeyCode.sorgu_deger("SELECT sAciklama1 FROM tbSiparisAciklamasi WHERE lSiparisNo = 8"))
         Assert.Equal(2, frm.dg.DataSource.Rows.Count)
         Assert.Equal(FormatNumber(1120, 2), frm.txt_lYekun.Text)
+        Hucre(frm, 0, 2, "5")
+        Assert.Equal(5D, Sayi("SELECT lMiktari FROM tbSiparis WHERE nStokID = 1"))
+        frm.Close()
+
+        frm = Siparis_ac(1, 1, #12/16/2026#, 8)
+        Assert.Equal({"Ahmet", "Yıldız Market"}, {frm.txt_sSiparisiAlan.Text, frm.txt_sSiparisiVeren.Text})
+        Hucre(frm, 1, 2, "3")
+        Assert.StartsWith("Ahmet ", KeyCode.sorgu_deger("SELECT sSiparisiAlan FROM tbSiparis WHERE nStokID = 2"))
     End Sub
 
     <Fact>

@@ -33,6 +33,7 @@ Public Class TalepTests
         Dim frm As frm_tbTalep = Talep_ac()
         Ekle(frm, "2*CAY001")
         Ekle(frm, "8690000000028")
+        Assert.Equal({"Uyarı"}, Diyaloglar(Sub() Ekle(frm, "x*CAY001")))
 
         Assert.Equal(2, frm.dg.DataSource.Rows.Count)
         Assert.Equal("Ekle", frm.lbl_info.Text)
@@ -65,6 +66,7 @@ Public Class TalepTests
         Assert.Equal({"KHV003", "CAY001"}, kayit.Rows.Cast(Of DataRow).Select(Function(r) r("STOKKODU").ToString))
         Assert.Equal({3D, 4D}, kayit.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("MIKTAR"))))
         Assert.Equal(2, frm.dg.DataSource.Rows.Count)
+        Assert.Equal("Kayıt Sayısı :2/Satır :2/Miktar: 7", frm.Label2.Text)
 
         Assert.Equal({"Stok Listesi"}, Diyaloglar(Sub() Ekle(frm, "Yok"), DialogResult.Cancel))
         Assert.Equal(2, frm.dg.DataSource.Rows.Count)
@@ -81,6 +83,9 @@ Public Class TalepTests
         frm.dg.CurrentCell = New DataGridCell(0, 4)
         frm.txt_sAra.Text = "iki yüz"
         Assert.Equal({"Uyarı"}, Diyaloglar(Sub() frm.btn_degistir.PerformClick()))
+        frm.dg.CurrentCell = New DataGridCell(0, 7)
+        Assert.Equal(4, CInt(frm.sec_sKod.SelectedValue))
+        frm.btn_degistir.PerformClick()
 
         Dim dr As DataRow = KeyCode.sorgu("SELECT * FROM ASTOKETIKETTALEPDETAY").Tables(0).Rows(0)
         Assert.Equal(5D, CDec(dr("MIKTAR")))

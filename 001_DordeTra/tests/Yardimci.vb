@@ -80,9 +80,10 @@ Module Yardimci
         frm.btn_degistir.PerformClick()
     End Sub
 
-    ''' <summary>Presses a key on a control.</summary>
+    ''' <summary>Presses a key on a control; a grid takes it as from its cell editor.</summary>
     Public Sub Tus(ByVal kontrol As Control, ByVal tus As Keys)
-        kontrol.GetType.GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(kontrol, {New KeyEventArgs(tus)})
+        Dim yontem As String = If(TypeOf kontrol Is DataGrid, "ProcessGridKey", "OnKeyDown")
+        kontrol.GetType.GetMethod(yontem, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(kontrol, {New KeyEventArgs(tus)})
     End Sub
 
     ''' <summary>Raises a control's Validating, as leaving it does.</summary>
