@@ -76,11 +76,13 @@ Public Module KeyCode
     Public Function sorgu_miktar_kod(ByVal metin As String, ByRef miktar As Decimal) As String
         Dim parcalar() As String = Split(metin, "*", 2)
         miktar = 1
-        If parcalar.Length = 2 AndAlso parcalar(0) <> "" AndAlso Not IsNumeric(parcalar(0)) Then
-            MsgBox("Lütfen Sayısal Veri Giriniz...!", MsgBoxStyle.Critical, "Uyarı")
-            Return Nothing
+        If parcalar.Length = 2 Then
+            If parcalar(0) <> "" AndAlso Not IsNumeric(parcalar(0)) Then
+                MsgBox("Lütfen Sayısal Veri Giriniz...!", MsgBoxStyle.Critical, "Uyarı")
+                Return Nothing
+            End If
+            miktar = sorgu_sayi(parcalar(0), 1)
         End If
-        If parcalar.Length = 2 Then miktar = sorgu_sayi(parcalar(0), 1)
         Return Trim(parcalar(parcalar.Length - 1))
     End Function
 
