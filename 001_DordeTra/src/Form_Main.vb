@@ -27,7 +27,7 @@ Public Class Form_Main
         Me.sec_nFirmaID = New System.Windows.Forms.ComboBox
         Me.sec_nSiparisTipi = New System.Windows.Forms.ComboBox
         Me.txt_dteSiparisTarihi = New System.Windows.Forms.DateTimePicker
-        Me.txt_lSiparisNo = New System.Windows.Forms.NumericUpDown
+        Me.txt_lSiparisNo = New SayiKutusu
         Me.btn_Siparis = New System.Windows.Forms.Button
         Me.btn_Talep = New System.Windows.Forms.Button
         Me.btn_Sayim = New System.Windows.Forms.Button

@@ -70,7 +70,7 @@ Partial Public Class frm_tbSiparis
         Me.lbl_Yekun = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.txt_dteFisTarihi = New System.Windows.Forms.DateTimePicker
-        Me.txt_lFisNo = New System.Windows.Forms.NumericUpDown
+        Me.txt_lFisNo = New SayiKutusu
         Me.txt_sSiparisiAlan = New System.Windows.Forms.TextBox
         Me.txt_sSiparisiVeren = New System.Windows.Forms.TextBox
         Me.txt_sNot1 = New System.Windows.Forms.TextBox

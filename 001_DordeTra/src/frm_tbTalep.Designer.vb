@@ -58,7 +58,7 @@ Partial Public Class frm_tbTalep
         Me.sec_bBirlestir = New System.Windows.Forms.CheckBox
         Me.Button1 = New System.Windows.Forms.Button
         Me.txt_dteFisTarihi = New System.Windows.Forms.DateTimePicker
-        Me.txt_lFisNo = New System.Windows.Forms.NumericUpDown
+        Me.txt_lFisNo = New SayiKutusu
         Me.txt_sNot = New System.Windows.Forms.TextBox
         Me.txt_sNot1 = New System.Windows.Forms.TextBox
         Me.txt_sNot2 = New System.Windows.Forms.TextBox

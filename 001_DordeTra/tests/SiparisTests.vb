@@ -27,6 +27,17 @@ Public Class SiparisTests
     End Sub
 
     <Fact>
+    Public Sub Form_Main_e_ard_arda_yazilan_numaralar_o_siparisleri_acar()
+        Dim ana As New Form_Main
+        ana.Show()
+        For Each lSiparisNo As Decimal In {7D, 8D, 9D}
+            ana.txt_lSiparisNo.Text = lSiparisNo.ToString
+            ana.btn_Siparis.PerformClick()
+            Assert.Equal(lSiparisNo, Application.OpenForms.OfType(Of frm_tbSiparis).Last.lSiparisNo)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Turkce_kulturde_satirli_siparis_acilir()
         Dim kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
@@ -168,7 +179,10 @@ Public Class SiparisTests
         frm.txt_sSiparisiAlan.Text = "Ahmet"
         frm.Button9.PerformClick()
         frm.TabControl1.SelectedIndex = 1
-        frm.txt_lFisNo.Value = 8
+        frm.txt_lFisNo.Text = "6"
+        frm.Button9.PerformClick()
+        frm.TabControl1.SelectedIndex = 1
+        frm.txt_lFisNo.Text = "8"
         frm.txt_dteFisTarihi.Value = #12/16/2026#
         frm.Button9.PerformClick()
 

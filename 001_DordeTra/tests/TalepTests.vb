@@ -99,11 +99,16 @@ Public Class TalepTests
         frm.txt_sNot2.Text = "Reyon 4"
         frm.sec_sTDepo.SelectedValue = "D002"
         Dogrula(frm.sec_sTDepo)
+        For Each lFisNo As String In {"5", "6"}
+            frm.txt_lFisNo.Text = lFisNo
+            Dogrula(frm.txt_lFisNo)
+        Next
         dr = KeyCode.sorgu("SELECT * FROM ASTOKETIKETTALEPBASLIK").Tables(0).Rows(0)
         Assert.Equal("Kasım sayımı", dr("ACIKLAMA"))
         Assert.Equal("Reyon 4", dr("KOD2"))
         Assert.Equal("D001", dr("DEPO"))
         Assert.Equal("D002", dr("TDEPO"))
+        Assert.Equal("6", dr("BELGENO"))
     End Sub
 
     <Fact>
