@@ -103,7 +103,7 @@ namespace MobilePrinter
                 if (subkey == null)
                 {
                     MessageBox.Show("Bluetooth is not found.\r\nPlease choose the proper port number.", "Info", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                    IsConnected = SelectSerialPort(showConnectedPrinterName);
+                    SelectSerialPort(showConnectedPrinterName);
                     return IsConnected;
                 }
 
@@ -140,7 +140,15 @@ namespace MobilePrinter
                     // again with their roles swapped.
                     IsConnected = Connect(inPort, outPort, showConnectedPrinterName);
                     if (IsConnected == false)
+                    {
                         IsConnected = Connect(outPort, inPort, showConnectedPrinterName);
+                        // Reconnect then reopens the ports in the roles that answered.
+                        if (IsConnected)
+                        {
+                            inPort = aryComPort[1];
+                            outPort = aryComPort[0];
+                        }
+                    }
                 }
                 catch (System.Exception)
                 {
@@ -152,7 +160,7 @@ namespace MobilePrinter
             /// <summary>
             /// Opens both ports and confirms the link by asking for the printer name. An empty
             /// reply counts as a failure: the ports are closed and false is returned. Errors while
-            /// opening leave IsConnected false.
+            /// opening close DataIn and leave IsConnected false.
             /// </summary>
             public bool Connect(string serialPortIn, string serialPortOut, ShowConnectedPrinterName showConnectedPrinterName)
             {
@@ -163,7 +171,8 @@ namespace MobilePrinter
                 try
                 {
                     DataIn = new SerialPort(serialPortIn);
-                    DataOut = new SerialPort(serialPortOut);
+                    // One port name for both directions is opened once, as a single port.
+                    DataOut = serialPortOut == serialPortIn ? DataIn : new SerialPort(serialPortOut);
 
                     try
                     {
@@ -177,6 +186,7 @@ namespace MobilePrinter
                     }
                     catch (System.Exception)
                     {
+                        DataIn.Close();
                     }
 
 
@@ -399,7 +409,7 @@ namespace MobilePrinter
                                 // Read blocks until at least one byte arrives or DataIn's
                                 // ReadTimeout expires. ReadTimeout is not set here, so the
                                 // SerialPort default applies.
-                                intPtr += DataIn.Read(byteReadBuffer, intPtr, intNewLocation);
+                                intPtr += DataIn.Read(byteReadBuffer, intPtr, intBufferSize - intPtr);
                             }
                             while (byteReadBuffer[intPtr - 1] != 0x1A);
                         }
@@ -411,8 +421,8 @@ namespace MobilePrinter
                             {
                                 do
                                 {
-                                    intNewLocation = DataIn.BytesToRead;
-                                    intPtr += DataIn.Read(byteReadBuffer, intPtr, intNewLocation);
+                                    // Read waits for the next piece instead of spinning.
+                                    intPtr += DataIn.Read(byteReadBuffer, intPtr, intBufferSize - intPtr);
 
                                 } while (byteReadBuffer[intPtr - 1] != 0x0A);
                             }
@@ -459,7 +469,7 @@ namespace MobilePrinter
 
                 if (frmPortSetting.ShowDialog() == DialogResult.OK)
                 {
-                    if (GetInboundPort().CompareTo("NO PORT SELECTED") == 0 || GetOutboundPort().CompareTo("NO PORT SELECTED") == 0)
+                    if (cmbDataInPortList.SelectedIndex <= 0 || cmbDataOutPortList.SelectedIndex <= 0)
                     {
                         MessageBox.Show("The ports were not set properly.", "Bluetooth Error #0005", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     }
@@ -527,6 +537,7 @@ namespace MobilePrinter
                 controlHeight = controlWidth;
                 
                 float font = (float)((controlWidth * 72 / g.DpiX) * 0.75);
+                g.Dispose();
 
                 leftX = 3; topY = 4;
                 
@@ -598,12 +609,14 @@ namespace MobilePrinter
 
                 // Index 0 is the placeholder. The SelectedIndexChanged handlers treat index 0 as
                 // no port chosen.
+                cmbDataInPortList.Items.Clear();
                 cmbDataInPortList.Items.Add("NO SELECTED");
                 for (int i = 0; i < strPortNames.Length; i++)
                 {
                     cmbDataInPortList.Items.Add(strPortNames[i]);
                 }
 
+                cmbDataOutPortList.Items.Clear();
                 cmbDataOutPortList.Items.Add("NO SELECTED");
                 for (int i = 0; i < strPortNames.Length; i++)
                 {

@@ -11,7 +11,7 @@ namespace MobilePrinter
     {
         /// <summary>
         /// Writes printer command text to StreamOut and reads replies from StreamIn; both are
-        /// opened on the same port name. Commands are encoded with the system default code page,
+        /// the same port, opened once. Commands are encoded with the system default code page,
         /// and write errors reach the caller. Some methods store the command length in the public
         /// bufferlength field, while others use a local variable.
         /// </summary>
@@ -29,14 +29,13 @@ namespace MobilePrinter
             public void openport(String comport, int portnumber)
             {
                 StreamIn = new SerialPort(comport, portnumber, Parity.None, 8, StopBits.One);
-                StreamOut = new SerialPort(comport, portnumber, Parity.None, 8, StopBits.One);
+                StreamOut = StreamIn;
 
                 try
                 {   //The device manager will make sure the device is ready.
                     //Please make sure device manager in the wince is active.
                     //Otherwise,it will get the exception.
                     StreamIn.Open();
-                    StreamOut.Open();
                     StreamIn.ReadTimeout = 10000;
                     StreamOut.WriteTimeout = 20000;
                 }
@@ -53,14 +52,13 @@ namespace MobilePrinter
             public void openport(String comport)
             {
                 StreamIn = new SerialPort(comport, 9600, Parity.None, 8, StopBits.One);
-                StreamOut = new SerialPort(comport, 9600, Parity.None, 8, StopBits.One);
+                StreamOut = StreamIn;
 
                 try
                 {   //The device manager will make sure the device is ready.
                     //Please make sure device manager in the wince is active.
                     //Otherwise,it will get the exception.
                     StreamIn.Open();
-                    StreamOut.Open();
                     StreamIn.ReadTimeout = 10000;
                     StreamOut.WriteTimeout = 20000;
                 }
@@ -339,8 +337,8 @@ namespace MobilePrinter
             {
                 //Get printer status
                 byte[] get_status = new byte[] { 0x1B, 0x21, 0x3F };
-                // Sends a fixed three-byte query, ignoring write errors, then waits 500 ms. It
-                // reads whatever is waiting, once.
+                // Sends a fixed three-byte query, then waits 500 ms. It reads whatever is
+                // waiting, once. A write error reaches the caller.
                 byte[] get_answer = new byte[1024];
 
                 int bufferlength = ((byte[])get_status).Length, bytelength = 0, i = 0;
@@ -349,9 +347,9 @@ namespace MobilePrinter
                 {
                     StreamOut.Write(get_status, 0, (int)(bufferlength));
                 }
-                catch (System.Exception)
+                catch (System.Exception ex)
                 {
-
+                    throw ex;
                 }
 
 

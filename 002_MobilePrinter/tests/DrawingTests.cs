@@ -62,6 +62,8 @@ namespace MobilePrinter.Tests
         [InlineData(BarcodeType.CODABAR, "123", "\"CODA\", 10, 1, 0, 2, 4, \"A123A\"")]
         [InlineData(BarcodeType.CODABAR, "b7c", "\"b7c\"")]
         [InlineData(BarcodeType.CODABAR, "A1234D", "\"A1234D\"")]
+        [InlineData(BarcodeType.CODABAR, "3000000000", "\"A3000000000A\"")]
+        [InlineData(BarcodeType.CODABAR, "B30000000007C", "\"B30000000007C\"")]
         [InlineData(BarcodeType.Code128, "ab1", "\"128\", 10, 1, 0, 2, 2, \"ab1\"")]
         [InlineData(BarcodeType.Code128A, "ab1", "\"128M\", 10, 1, 0, 2, 2, \"!103AB1\"")]
         [InlineData(BarcodeType.Code128B, "ab1", "\"!104ab1\"")]
@@ -120,6 +122,17 @@ namespace MobilePrinter.Tests
         {
             string buf = Draw(() => Drawing.Barcode(0, 0, BarcodeType.Code39, 10, HumanReadable.None, Rotation.Rotation0, ratio, multiple, "A"));
             Assert.Equal("BARCODE 0, 0, \"39\", 10, 0, 0, " + expected + ", \"A\"\r\n", buf);
+        }
+
+        [Fact]
+        public void Barcode_height_turns_into_dots_before_it_is_cut_to_whole_dots()
+        {
+            SystemSetup.ClearCommandBuffer();
+            SystemSetup.Unit(MeasurementUnitSystem.inch, PrinterResolution.dpi203);
+            Drawing.Barcode(0, 0, BarcodeType.Code39, 0.5f, HumanReadable.None, Rotation.Rotation0, NarrorwWideRatio.OneToOne, 1, "A");
+            Drawing.Barcode(0, 0, BarcodeType.Code39, 0.5f, HumanReadable.None, Rotation.Rotation0, NarrorwWideRatio.OneToOne, 1, Alignment.Left, "A");
+            Assert.Equal(new[] { "BARCODE 0, 0, \"39\", 101,", "BARCODE 0, 0, \"39\", 101," },
+                LabelBufferTests.Buffer().Split('\n').Take(2).Select(line => line.Substring(0, 24)));
         }
 
         [Fact]

@@ -56,7 +56,9 @@ namespace MobilePrinter.Tests
         public void Every_setup_call_writes_its_command()
         {
             Start();
-            SystemSetup.LabelSetup(400, 240, SensorType.BlackMark, 16, 2, 3, 10, Direction.BottomToTop);
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("tr-TR");
+            SystemSetup.LabelSetup(400, 240, SensorType.BlackMark, 16, 2, 3.5f, 10, Direction.BottomToTop);
             SystemSetup.LabelSetup(400, 240, SensorType.Continuous, 16, 2, 3, 10);
             SystemSetup.LabelSize(400, 240);
             SystemSetup.GapSize(16);
@@ -77,12 +79,13 @@ namespace MobilePrinter.Tests
             SystemSetup.SendCommand("SOUND 1,100\r\n");
             SystemSetup.SendCommand(new byte[] { 0x41, 0x42, 0x0D, 0x0A }, 4);
             StatusPolling.RestartPrinter();
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture;
 
             Assert.Equal(
-                "SIZE 400 dot, 240 dot\r\nBLINE 16 dot, 2 dot\r\nSPEED 3\r\nDENSITY 10\r\nDIRECTION 1\r\n" +
+                "SIZE 400 dot, 240 dot\r\nBLINE 16 dot, 2 dot\r\nSPEED 3.5\r\nDENSITY 10\r\nDIRECTION 1\r\n" +
                 "SIZE 400 dot, 240 dot\r\nGAP 0, 0\r\nSPEED 3\r\nDENSITY 10\r\n" +
                 "SIZE 400 dot, 240 dot\r\nGAP 16 dot, 0\r\nGAP 16 dot, 4 dot\r\nBLINE 16 dot, 0\r\nBLINE 16 dot, 4 dot\r\n" +
-                "OFFSET 8 dot\r\nSPEED 4\r\nSPEED " + 2.5f + "\r\nDENSITY 12\r\nDENSITY " + 7.5f + "\r\n" +
+                "OFFSET 8 dot\r\nSPEED 4\r\nSPEED 2.5\r\nDENSITY 12\r\nDENSITY 7.5\r\n" +
                 "DIRECTION 0, 1\r\nDIRECTION 1\r\nCLS\r\nPRINT 3\r\nSELFTEST\r\nINITIALPRINTER\r\n" +
                 "SOUND 1,100\r\nAB\r\n\x1B!R", Buffer());
 
@@ -117,7 +120,7 @@ namespace MobilePrinter.Tests
             PostPrintAction.Cutter();
             PostPrintAction.PartialCutter(3);
             PostPrintAction.PartialCutter();
-            Assert.Equal("SET TEAR OFF\r\nSET TEAR ON\r\nSET PEEL ON\r\nSET CUTTER 2\r\nSET CUTTER BATCH\r\n" +
+            Assert.Equal("SET TEAR OFF\r\nSET PEEL OFF\r\nSET CUTTER OFF\r\nSET PARTIAL_CUTTER OFF\r\nSET TEAR ON\r\nSET PEEL ON\r\nSET CUTTER 2\r\nSET CUTTER BATCH\r\n" +
                 "SET PARTIAL_CUTTER 3\r\nSET PARTIAL_CUTTER BATCH\r\n", Buffer());
         }
 

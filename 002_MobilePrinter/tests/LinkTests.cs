@@ -131,6 +131,23 @@ namespace MobilePrinter.Tests
                 Assert.Equal(new[] { "Info", "Select Port number", "Bluetooth Message" }, shown);
                 Dialogs.While(() => link.Close());
 
+                // Shown again, the lists hold each port once and the remembered port is no longer
+                // among them: OK refuses the ports and nothing is connected.
+                int placeholders = 0;
+                shown = Dialogs.While(() => connected = link.Connect(ShowConnectedPrinterName.YES), dialog =>
+                {
+                    if (dialog.Text != "Select Port number") return false;
+                    placeholders = Dialogs.All(dialog).OfType<ComboBox>().Sum(list => list.Items.Cast<object>().Count(item => (string)item == "NO SELECTED"));
+                    var ok = Dialogs.All(dialog).OfType<Button>().First(b => b.Text == "OK");
+                    if (!ok.Enabled) return false;
+                    ok.PerformClick();
+                    return true;
+                });
+                Assert.Equal(2, placeholders);
+                Assert.Equal(new[] { "Info", "Select Port number", "Bluetooth Error #0005" }, shown);
+                Assert.False(connected);
+                Assert.False(link.IsConnected);
+
                 using (var key = Registry.LocalMachine.CreateSubKey(RegisteredPorts + @"\Printer"))
                     key.SetValue("Port", printer.SerialPort + "\0");
                 try
@@ -160,6 +177,10 @@ namespace MobilePrinter.Tests
                 var shown = Dialogs.While(() => connected = link.Connect(silent.SerialPort, silent.SerialPort, ShowConnectedPrinterName.YES));
                 Assert.False(connected);
                 Assert.Equal(new[] { "Bluetooth Error #0001", "Bluetooth Message" }, shown);
+                Assert.False(link.DataIn.IsOpen);
+
+                // The reply port opens, the command port does not: the reply port is let go.
+                Assert.False(link.Connect(silent.SerialPort, silent.SerialPort + "-none", ShowConnectedPrinterName.NO));
                 Assert.False(link.DataIn.IsOpen);
             }
         }

@@ -33,6 +33,7 @@ namespace MobilePrinter.Tests
                 var list = StatusPolling.GetFileList(link);
                 Assert.True(list.successful);
                 Assert.Equal(names, list.items.Take(list.count));
+                Dialogs.While(() => StatusPolling.GetFileList(new Bluetooth()));
                 var forms = StatusPolling.GetFormList(link);
                 Assert.Equal(new[] { "A.BAS", "B.BAS" }, forms.items.Take(forms.count));
                 Dialogs.While(() => link.Close());

@@ -634,10 +634,9 @@ namespace MobilePrinter.BarcodePrinter
 
                             try
                             {
-                                // int.Parse is only a test here. It also rejects numbers above
-                                // 2147483647, so ten digits such as 3000000000 fail even though
-                                // they are all digits.
-                                int.Parse(postfix);
+                                // The parse is only a test here. decimal holds up to 28 digits,
+                                // so a long all-digit value such as 3000000000 passes.
+                                decimal.Parse(postfix, System.Globalization.NumberStyles.Integer);
                                 // This break leaves the switch, so a value with its own start and
                                 // stop letters skips the wrapping below.
                                 break;
@@ -654,7 +653,7 @@ namespace MobilePrinter.BarcodePrinter
                     try
                     {
                         //By Intellitac convention
-                        int.Parse(data);
+                        decimal.Parse(data, System.Globalization.NumberStyles.Integer);
                         data = "A" + data + "A";
                     }
                     catch
@@ -1533,7 +1532,7 @@ namespace MobilePrinter.BarcodePrinter
                                 (int)(x * fUnitBase),
                                 (int)(y * fUnitBase),
                                 strBarcodeType[(int)type],          //type
-                                ((int)height) * fUnitBase,
+                                (int)(height * fUnitBase),
                                 ((int)humanreadable),
                                 ((int)rotation) * 90,               //rotation
                                 N * multiple,                       //NARROW
@@ -1737,7 +1736,7 @@ namespace MobilePrinter.BarcodePrinter
 
                             try
                             {
-                                int.Parse(postfix);
+                                decimal.Parse(postfix, System.Globalization.NumberStyles.Integer);
                                 break;
                             }
                             catch
@@ -1747,12 +1746,12 @@ namespace MobilePrinter.BarcodePrinter
                                 return false;
                             }
                         }
-                    // A value without start and stop letters must parse as an int and is wrapped
-                    // as "A...A".
+                    // A value without start and stop letters must parse as a whole number and is
+                    // wrapped as "A...A".
                     try
                     {
                         //By Intellitac convention
-                        int.Parse(data);
+                        decimal.Parse(data, System.Globalization.NumberStyles.Integer);
                         data = "A" + data + "A";
                     }
                     catch
@@ -2330,6 +2329,9 @@ namespace MobilePrinter.BarcodePrinter
                         }
                     }
 
+                    if (data.Length > 11)
+                        data = data.Substring(0, 11);
+
                     break;
 
                 case BarcodeType.UPCA:
@@ -2607,7 +2609,7 @@ namespace MobilePrinter.BarcodePrinter
                                 (int)(x * fUnitBase),
                                 (int)(y * fUnitBase),
                                 strBarcodeType[(int)type],          //type
-                                ((int)height) * fUnitBase,
+                                (int)(height * fUnitBase),
                                 ((int)humanreadable),
                                 ((int)rotation) * 90,               //rotation
                                 N * multiple,                       //N

@@ -1,7 +1,7 @@
 namespace MobilePrinter.BarcodePrinter
 {
 	/// <summary>
-	/// Each method appends one SET line to the shared buffer and always returns true.
+	/// Each method appends its SET lines to the shared buffer and always returns true.
 	/// </summary>
 	public abstract class PostPrintAction : SystemSetup
 	{
@@ -10,8 +10,8 @@ namespace MobilePrinter.BarcodePrinter
 		/// </summary>
 		public static bool None()
 		{
-			// Only TEAR OFF is sent; earlier PEEL or CUTTER settings are not turned off here.
-			string commandString = "SET TEAR OFF\r\n";
+			// Tear, peel and both cutters are turned off, whichever was chosen before.
+			string commandString = "SET TEAR OFF\r\nSET PEEL OFF\r\nSET CUTTER OFF\r\nSET PARTIAL_CUTTER OFF\r\n";
 
 			return WritePrinterCommandBuf(commandString);
 		}

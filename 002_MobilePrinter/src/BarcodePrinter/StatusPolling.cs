@@ -20,7 +20,7 @@ namespace MobilePrinter.BarcodePrinter {
 
         /// <summary>
         /// Splits a list reply into lines at CR or LF. The static flags pick the filter: a file
-        /// list keeps every line, empty ones included, while a form list keeps only non-empty lines
+        /// list keeps every non-empty line, while a form list keeps only non-empty lines
         /// containing ".BAS".
         /// </summary>
         private static StructOfFileList ProcessFormList(byte[] data, int count){
@@ -47,7 +47,7 @@ namespace MobilePrinter.BarcodePrinter {
                     str += Encoding.Default.GetString(data, j, 1);
                 }
                 else {
-                    if(StatusPolling.boolGetFileList)
+                    if(StatusPolling.boolGetFileList && str != "")
                     {
                         FileNames[i] = str;
                         i++;
@@ -68,8 +68,8 @@ namespace MobilePrinter.BarcodePrinter {
                 structFileList.count      = i;
                 structFileList.successful = true;
             }
-            // Both flags are cleared after every parse, so each listing call must set its flag
-            // again before the reply is parsed.
+            // Both flags are cleared after every parse; each listing call clears the other's flag
+            // and sets its own before the reply is parsed.
             StatusPolling.boolGetFileList = false;
             StatusPolling.boolGetFormList = false;
 
@@ -140,6 +140,7 @@ namespace MobilePrinter.BarcodePrinter {
             structFileList.count                = 0;
             structFileList.items                = null;
             structFileList.successful           = false;
+            boolGetFormList = false;
             boolGetFileList = true;
             if(portName.ToString() == "MobilePrinter.Connectivity.Bluetooth"){
                 Bluetooth bluetooth  = (Bluetooth)portName;
@@ -189,6 +190,7 @@ namespace MobilePrinter.BarcodePrinter {
             structFileList.count      = 0;
             structFileList.items      = null;
             structFileList.successful = false;
+            boolGetFileList = false;
 
             if(portName.ToString() == "MobilePrinter.Connectivity.Bluetooth"){
                 Bluetooth bluetooth  = (Bluetooth)portName;

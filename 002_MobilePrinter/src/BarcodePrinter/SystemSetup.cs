@@ -126,10 +126,9 @@ namespace MobilePrinter.BarcodePrinter
 					break;
 			}
 
-			// Speed and density are written without unit conversion, and float formatting follows
-			// the current culture, so a decimal comma may appear.
-			commandString += string.Format("SPEED {0}\r\n", speed);
-			commandString += string.Format("DENSITY {0}\r\n", density);
+			// Speed and density are written without unit conversion, always with a decimal point.
+			commandString += string.Format(System.Globalization.CultureInfo.InvariantCulture, "SPEED {0}\r\n", speed);
+			commandString += string.Format(System.Globalization.CultureInfo.InvariantCulture, "DENSITY {0}\r\n", density);
 
 			return WritePrinterCommandBuf(commandString);
 		}
@@ -171,8 +170,8 @@ namespace MobilePrinter.BarcodePrinter
 					break;
 			}
 
-			commandString += string.Format("SPEED {0}\r\n", speed);
-			commandString += string.Format("DENSITY {0}\r\n", density);
+			commandString += string.Format(System.Globalization.CultureInfo.InvariantCulture, "SPEED {0}\r\n", speed);
+			commandString += string.Format(System.Globalization.CultureInfo.InvariantCulture, "DENSITY {0}\r\n", density);
 			commandString += string.Format("DIRECTION {0}\r\n", (int)direction ); 
 
 			return WritePrinterCommandBuf(commandString);
@@ -266,7 +265,7 @@ namespace MobilePrinter.BarcodePrinter
 		/// </summary>
 		public static bool Speed(float ips)
 		{
-			string commandString = string.Format("SPEED {0}\r\n", ips);
+			string commandString = string.Format(System.Globalization.CultureInfo.InvariantCulture, "SPEED {0}\r\n", ips);
 
 			return WritePrinterCommandBuf(commandString);
 		}
@@ -276,7 +275,7 @@ namespace MobilePrinter.BarcodePrinter
 		/// </summary>
 		public static bool Darkness(float density)
 		{
-			string commandString = string.Format("DENSITY {0}\r\n", density);
+			string commandString = string.Format(System.Globalization.CultureInfo.InvariantCulture, "DENSITY {0}\r\n", density);
 
 			return WritePrinterCommandBuf(commandString);
 		}

@@ -52,15 +52,17 @@ namespace MobilePrinter.Connectivity {
                         IsConnected = true;
                     }
                     // An empty name marks the connection as failed even though the socket connect
-                    // succeeded.
+                    // succeeded, and the socket is closed.
                     if( tempStr == "") {
                         MessageBox.Show("Printer can't be connected.", "Ethernet Error #0001",MessageBoxButtons.OK, MessageBoxIcon.Information);
+                        newclient.Close();
                         IsConnected = false;
                     }
                 }                               
             }
             catch (SocketException e) {
                 MessageBox.Show(e.ToString(), "Ethernet Error #0002",MessageBoxButtons.OK, MessageBoxIcon.Information);
+                newclient.Close();
                 IsConnected = false;
             }
 
@@ -96,12 +98,14 @@ namespace MobilePrinter.Connectivity {
                     }
                     if( tempStr =="") {
                         MessageBox.Show("Printer can't be connected.", "Ethernet Error #0003",MessageBoxButtons.OK, MessageBoxIcon.Information);
+                        newclient.Close();
                         IsConnected = false;
                     }
                 }                  
             }
             catch (SocketException e) {
                 MessageBox.Show(e.ToString(), "Ethernet Error #0004",MessageBoxButtons.OK, MessageBoxIcon.Information);
+                newclient.Close();
                 IsConnected = false;
             }
     

@@ -30,6 +30,7 @@ namespace MobilePrinter.SOLVOFENWinCE
             }
             catch (Exception ex)
             {
+                client.Close();
                 throw ex;
             }
         }
