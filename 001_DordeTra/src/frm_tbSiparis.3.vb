@@ -224,12 +224,12 @@ Partial Public Class frm_tbSiparis
                 If Trim(y_("nKdvOrani")) <> -1 Then yeni_("nKdvOrani") = y_("nKdvOrani")
 
                 ' A non-zero agreement price overrides any price type. VAT is removed with the
-                ' stock's rate, not the agreement's.
+                ' line's rate, the agreement's unless it is -1, as it is added back below.
                 If Trim(y_("lFiyat")) <> 0 Then
                     yeni_("lBrutFiyat") = y_("lFiyat")
                     If KeyCode.bFiyatKdvHaric = False Then
                         lFiyat = (y_("lFiyat")) _
-                            / ((100 + y_stok("nKdvOrani")) / 100)
+                            / ((100 + yeni_("nKdvOrani")) / 100)
                     Else
                         lFiyat = y_("lFiyat")
                     End If
@@ -246,7 +246,7 @@ Partial Public Class frm_tbSiparis
 
             End If
 
-            yeni_("sFiyatTipi") = Trim(sFiyatTipi)
+            yeni_("sFiyatTipi") = Trim(yeni_("sFiyatTipi"))
 
 
             ' The import amount runs after the import price, so it wins when both flags are set.
@@ -392,8 +392,8 @@ Partial Public Class frm_tbSiparis
             'Sipariş kaydediliyor.
             Try
 
-                ' An exception here is swallowed. yeni is cleared below either way, so the header
-                ' save is tried only once.
+                ' A failure is shown. yeni is cleared below either way; the header is saved again
+                ' when the order is loaded.
                 tbSiparis_Aciklamasi_kaydet_yeni(nSiparisTipi,
                                                       lSiparisNo,
                                                       nFirmaID,
@@ -407,7 +407,7 @@ Partial Public Class frm_tbSiparis
                 yeni = False
 
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Uyarı")
             End Try
 
         Else

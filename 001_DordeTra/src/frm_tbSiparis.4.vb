@@ -33,7 +33,7 @@ Partial Public Class frm_tbSiparis
 
             '///genel düzeltmeler...
             If dr_tbSiparis("lBirimMiktar") = 0 Then dr_tbSiparis("lBirimMiktar") = 1
-            If dr_tbSiparis("lMiktari") = 0 Then dr_tbSiparis("lMiktari") = 1
+            If dr_tbSiparis("lMiktar") = 0 Then dr_tbSiparis("lMiktar") = 1
             '///*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
 
             '1) lMiktari = lMiktar * lBirimMiktar

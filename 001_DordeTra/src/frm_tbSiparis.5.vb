@@ -93,6 +93,7 @@ Partial Public Class frm_tbSiparis
         ' multiplier, not the unit name.
         sec_sKod.Text = row1.Item("sBirimCinsi")
         sec_sKod.Visible = True
+        txt_dteTarih1.Visible = False
         txt_sAra.Visible = False
         txt_sAra.Enabled = True
         btn_degistir.Enabled = True

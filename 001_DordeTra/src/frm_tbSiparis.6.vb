@@ -356,7 +356,7 @@ Partial Public Class frm_tbSiparis
         ınputPanel1.Visible = True
     End Sub
     Private Sub txt_sSiparisiAlan_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
-        ınputPanel1.Visible = True
+        ınputPanel1.Visible = False
     End Sub
     Private Sub txt_sSiparisiAlan_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         ınputPanel1.Visible = False

@@ -74,6 +74,8 @@ Partial Public Class frm_tbSiparis
             l_Isk2.Text = Format(sorgu_sayi(dr.Item("ISK2"), 0), "#,0.##")
             l_Isk3.Text = Format(sorgu_sayi(dr.Item("ISK3"), 0), "#,0.##")
             l_Isk4.Text = Format(sorgu_sayi(dr.Item("ISK4"), 0), "#,0.##")
+            ' The row holds four discounts, so the fifth starts at 0 for each row.
+            l_Isk5.Text = 0
             l_KdvOrani.Text = Format(dr.Item("nKdvOrani"), "#,0.##")
             l_Isk_Net.Text = Format(dr.Item("nIskontoYuzdesi"), "#,0.##")
 
@@ -146,7 +148,7 @@ Partial Public Class frm_tbSiparis
         iskonto1 = (iskonto_) * ((100 - l_Isk2.Text) / 100)
         iskonto2 = (iskonto1) * ((100 - l_Isk3.Text) / 100)
         iskonto3 = (iskonto2) * ((100 - l_Isk4.Text) / 100)
-        iskonto4 = (iskonto3) * ((100 - l_Isk5.Text) / 100)
+        iskonto4 = (iskonto3) * ((100 - sorgu_sayi(l_Isk5.Text, 0)) / 100)
         iskntoto = iskonto4
 
         Try
@@ -407,7 +409,6 @@ Partial Public Class frm_tbSiparis
                     Case 13
                     Case 14
                     Case 15
-                    Case 16
                     Case 17
                         degeryay(collDovizFiyati.MappingName, True)
                     Case 16
@@ -416,6 +417,7 @@ Partial Public Class frm_tbSiparis
 
 
                 End Select
+                dr.EndEdit()
 
                 Cursor.Current = Cursors.Default
                 Cursor.Hide()

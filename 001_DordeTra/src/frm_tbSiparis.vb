@@ -163,6 +163,7 @@ Partial Class frm_tbSiparis
         If sConnection.State = ConnectionState.Closed Then sConnection.Open()
         sCommand.CommandText = query
         nStokID = sCommand.ExecuteScalar
+        sConnection.Close()
 
         sorgula_nStokID = nStokID
     End Function
@@ -245,7 +246,7 @@ Partial Class frm_tbSiparis
         ' 0.
         sCommand.CommandText = sorgu_query("SELECT     ISNULL(SUM(lBorcTutar - lAlacakTutar),0) AS lBakiye " _
                                 & "FROM         tbMuhasebeFisi " _
-                                & "WHERE (dteFisTarihi = '" & dteFisTarihi & "') AND (sMuhFisTipi = " & sMuhFisTipi & ") AND (lFisno = " & lFisNo & ")")
+                                & "WHERE (dteFisTarihi = '" & sorgu_tarih_mdy(dteFisTarihi) & "') AND (sMuhFisTipi = " & sMuhFisTipi & ") AND (lFisno = " & lFisNo & ")")
         lBakiye = sCommand.ExecuteScalar
 
         sConnection.Close()
@@ -394,9 +395,8 @@ Partial Class frm_tbSiparis
 
         Me.dg.DataSource = Me.ds_tbSiparis.Tables(0)
 
-        ' Totals come from the local database even though the lines above were read from the
-        ' central server.
-        Dataload_tbYekun(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID)
+        ' Totals come from the central server too, where the lines above were read.
+        Dataload_tbYekun(dteSiparisTarihi, nSiparisTipi, lSiparisNo, nFirmaID, True)
 
         If Me.ds_tbSiparis.Tables(0).Rows.Count > 0 Then
             Me.dg.CurrentRowIndex = Me.ds_tbSiparis.Tables(0).Rows.Count - 1
@@ -418,7 +418,7 @@ Partial Class frm_tbSiparis
     End Sub
 
 
-    Sub Dataload_tbYekun(ByVal dteSiparisTarihi As String, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long)
+    Sub Dataload_tbYekun(ByVal dteSiparisTarihi As String, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long, Optional ByVal bMerkez As Boolean = False)
 
         Dim iRecordsAffected As Integer
         Try
@@ -431,9 +431,11 @@ Partial Class frm_tbSiparis
         Catch ex As Exception
         End Try
 
-        Dim s As New SqlServerCe.SqlCeCommand
-        Dim da As New SqlServerCe.SqlCeDataAdapter
-        Dim sConnection As New SqlServerCe.SqlCeConnection(KeyCode.sDatabase)
+        Dim s As Object = New SqlServerCe.SqlCeCommand
+        Dim da As Object = New SqlServerCe.SqlCeDataAdapter
+        Dim sConnection As Object = New SqlServerCe.SqlCeConnection(KeyCode.sDatabase)
+        ' With bMerkez the same totals are read from the central server.
+        If bMerkez Then s = New SqlClient.SqlCommand : da = New SqlDataAdapter : sConnection = New SqlConnection(Me.sConnection)
 
         da.SelectCommand = s
         s.CommandTimeout = 0
@@ -441,7 +443,7 @@ Partial Class frm_tbSiparis
         ' VAT is rounded to 2 decimals per line and then summed, so it can differ from rounding
         ' the order total. Two lines of 10.05 at 8% give 0.80 + 0.80 = 1.60, while 20.10 × 8%
         ' rounds to 1.61. nIsk is a fraction of the gross, not a percentage: a gross of 200 and a
-        ' net of 180 give 20 / 200 = 0.10.
+        ' net of 180 give 20 / 200 = 0.10, shown as % 10.00.
         s.CommandText = sorgu_query("SELECT SUM(tbSiparis.lMiktari) AS lMiktari, " _
         & "SUM(tbSiparis.lIskontosuzTutari) AS lIskontosuzTutari, " _
         & "SUM(tbSiparis.lIskontosuzTutari - tbSiparis.lTutari) AS lIskonto," _
@@ -468,7 +470,7 @@ Partial Class frm_tbSiparis
             With Me.ds_tbSiparisToplam.Tables(0).Rows(0)
                 Me.txt_lToplamMiktar.Text = Format(sorgu_sayi(.Item("lMiktari"), 0), "#,0.###")
                 Me.txt_lMalBedeli.Text = FormatNumber(sorgu_sayi(.Item("lIskontosuzTutari"), 0), 2)
-                Me.txt_nSatirIskontoYuzdesi.Text = "% " & FormatNumber(sorgu_sayi(.Item("nIsk"), 0), 2)
+                Me.txt_nSatirIskontoYuzdesi.Text = "% " & FormatNumber(sorgu_sayi(.Item("nIsk"), 0) * 100, 2)
                 Me.txt_lSatirIskontosu.Text = FormatNumber(sorgu_sayi(.Item("lIskonto"), 0), 2)
                 ' Footer discount and extra cost are not computed here. The Double 0.0 is shown as
                 ' the text "0".

@@ -251,6 +251,8 @@ Partial Public Class frm_tbTalep
             txt_sAra.Visible = True
             txt_sAra.Text = ""
             txt_sAra.Focus()
+        Else
+            form.Dispose()
         End If
 
     End Sub

@@ -255,7 +255,7 @@ Partial Public Class frm_tbTalep
         ' Skips while yuklendi is False, so control changes raised before that do not write the
         ' header.
         If Not yuklendi Then Exit Sub
-        ' Any failure in this block is swallowed: fields already assigned stay changed in
+        ' Any failure in this block is shown: fields already assigned stay changed in
         ' dr_baslik, but nothing is saved.
         Try
             dr_baslik("TARIH") = txt_dteFisTarihi.Value
@@ -276,6 +276,7 @@ Partial Public Class frm_tbTalep
             ' HESAPADI goes through ToString and tolerates DBNull.
             baslik_kaydet_degistir(CLng(dr_baslik("IND")), CStr(dr_baslik("TARIH")), CStr(dr_baslik("BELGENO")), CStr(dr_baslik("ACIKLAMA")), CStr(dr_baslik("KOD1")), CStr(dr_baslik("KOD2")), CStr(dr_baslik("KOD3")), CStr(dr_baslik("KOD4")), CStr(dr_baslik("KOD5")), CStr(dr_baslik("SONUC")), CStr(dr_baslik("DEPO")), CStr(dr_baslik("TDEPO")), 0, CByte(dr_baslik("TRANSFER")), CLng(dr_baslik("HESAPNO")), dr_baslik("HESAPADI").ToString)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Uyarı")
         End Try
     End Sub
     ''' <summary>

@@ -49,9 +49,16 @@ Partial Public Class frm_tbTalep
 
         Dim rownum As Integer = 17
         Dim dr_hareket As DataRow
-        ' Each product row takes one line from row 17 on, and rownum is not compared with the page
-        ' height. With no rows, the separator falls on row 17.
+        ' Each product row takes one line from row 17 on. With no rows, the separator falls on row
+        ' 17.
         For Each dr_hareket In ds_hareket.Tables(0).Rows
+            ' A full page is printed and the lines go on from row 17 of a new one, leaving the
+            ' last two rows of the page for the totals.
+            If rownum > If(sec_sKagit.Text = "A5", 33, 48) - 3 Then
+                pr.Print()
+                pr.NewPage()
+                rownum = 17
+            End If
             urunler = KeyCode.degeruzunlukkontrol(dr_hareket("STOKKODU").ToString, 7)
             urunler = urunler & KeyCode.degeruzunlukkontrol(dr_hareket("MALINCINSI").ToString, 18)
             ' Line widths add up to 7 + 18 + 8 + 1 + 4 = 38 characters, written from column 2.
@@ -113,6 +120,11 @@ Partial Public Class frm_tbTalep
         Dim rownum As Integer = 17
         Dim dr_hareket As DataRow
         For Each dr_hareket In ds_hareket.Tables(0).Rows
+            If rownum > If(sec_sKagit.Text = "A5", 33, 48) - 3 Then
+                pr.Print()
+                pr.NewPage()
+                rownum = 17
+            End If
             urunler = KeyCode.degeruzunlukkontrol(dr_hareket("MALINCINSI").ToString, 18)
 
             ' Values 1 to 4 print the label count, then the quantity. Any other value prints no
@@ -126,11 +138,11 @@ Partial Public Class frm_tbTalep
                 urunler = urunler & KeyCode.sayiuzunlukkontrol_deger(dr_hareket("MIKTAR"), 8, " ")
             End If
 
-            ' Line widths add up to 18 + 7 + 8 + 1 + 4 + 1 + 6 + 1 + 9 = 55 characters from column
+            ' Line widths add up to 18 + 7 + 8 + 1 + 4 + 1 + 8 + 1 + 9 = 57 characters from column
             ' 2, inside the 59 columns of the page.
             urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(Trim(dr_hareket("RENK")).ToString, 4, " ")
             ' Two decimals are printed, with grouping and sign taken from the regional settings.
-            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("FIYAT1"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 6, " ")
+            urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("FIYAT1"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 8, " ")
             urunler = urunler & " " & KeyCode.sayiuzunlukkontrol_deger(FormatNumber(dr_hareket("MIKTAR") * dr_hareket("FIYAT1"), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault), 9, " ")
             pr.WriteToLogicalPage(2, rownum, urunler)
             rownum = rownum + 1

@@ -62,8 +62,8 @@ Partial Public Class frm_tbTalep
         comm.CommandText = sorgu_query("   UPDATE    ASTOKETIKETTALEPDETAY  SET          " & _
                                        "    EVRAKNO = " & EVRAKNO & " , STOKNO = " & STOKNO & " , STOKKODU = @STOKKODU, MALINCINSI = @MALINCINSI , " & _
                                        "BARCODE = @BARCODE , RENK = @RENK,  BEDEN = @BEDEN, MODEL = @MODEL, ETIKET = @ETIKET , " & _
-                                       "ACIKLAMA = @ACIKLAMA , DEPO = @DEPO , MIKTAR = " & MIKTAR & " , sFiyatTipi = @sFiyatTipi," & _
-                                       "FIYAT1 = " & FIYAT1 & " , FIYAT2 = " & FIYAT2 & " , FIYAT3 = " & FIYAT3 & "  " & _
+                                       "ACIKLAMA = @ACIKLAMA , DEPO = @DEPO , MIKTAR = @MIKTAR , sFiyatTipi = @sFiyatTipi," & _
+                                       "FIYAT1 = @FIYAT1 , FIYAT2 = @FIYAT2 , FIYAT3 = @FIYAT3  " & _
                                        "WHERE IND = " & ind & "")
         comm.Parameters.AddWithValue("@STOKKODU", If(STOKKODU, ""))
         comm.Parameters.AddWithValue("@MALINCINSI", If(MALINCINSI, ""))
@@ -75,6 +75,10 @@ Partial Public Class frm_tbTalep
         comm.Parameters.AddWithValue("@ACIKLAMA", If(ACIKLAMA, ""))
         comm.Parameters.AddWithValue("@DEPO", If(DEPO, ""))
         comm.Parameters.AddWithValue("@sFiyatTipi", If(sFiyatTipi, ""))
+        comm.Parameters.AddWithValue("@MIKTAR", MIKTAR)
+        comm.Parameters.AddWithValue("@FIYAT1", FIYAT1)
+        comm.Parameters.AddWithValue("@FIYAT2", FIYAT2)
+        comm.Parameters.AddWithValue("@FIYAT3", FIYAT3)
         comm.ExecuteNonQuery()
         conn.Close()
         comm = Nothing
@@ -94,8 +98,9 @@ Partial Public Class frm_tbTalep
         ' The update also requires EVRAKNO, so an IND that belongs to a different document changes
         ' nothing.
         comm.CommandText = sorgu_query("   UPDATE    ASTOKETIKETTALEPDETAY  SET          " & _
-                                       "    MIKTAR = " & Miktar & "   " & _
+                                       "    MIKTAR = @MIKTAR   " & _
                                        "WHERE IND = " & ind & " AND EVRAKNO = " & EVRAKNO & " ")
+        comm.Parameters.AddWithValue("@MIKTAR", Miktar)
         comm.ExecuteNonQuery()
         conn.Close()
         comm = Nothing
@@ -132,11 +137,11 @@ Partial Public Class frm_tbTalep
         ' Runs as three separate statements with no transaction, so if a later one fails the
         ' earlier deletes remain. Detail and master are limited to type 'T' and the given date;
         ' tbStokFisiAciklamasi is matched by ID alone.
-        comm.CommandText = sorgu_query(" DELETE FROM tbStokFisiDetayi WHERE     (nStokFisiID IN (@nStokFisiID, @lTransferFisiID)) AND sFisTipi = 'T' and dteFisTarihi = '" & dteFisTarihi & "' ")
+        comm.CommandText = sorgu_query(" DELETE FROM tbStokFisiDetayi WHERE     (nStokFisiID IN (@nStokFisiID, @lTransferFisiID)) AND sFisTipi = 'T' and dteFisTarihi = '" & sorgu_tarih_mdy(dteFisTarihi) & "' ")
         comm.ExecuteNonQuery()
         comm.CommandText = sorgu_query(" DELETE FROM tbStokFisiAciklamasi WHERE     (nStokFisiID IN (@nStokFisiID, @lTransferFisiID))")
         comm.ExecuteNonQuery()
-        comm.CommandText = sorgu_query(" DELETE FROM tbStokFisiMaster WHERE     (nStokFisiID IN (@nStokFisiID, @lTransferFisiID)) and sFisTipi ='T' and dteFisTarihi = '" & dteFisTarihi & "'")
+        comm.CommandText = sorgu_query(" DELETE FROM tbStokFisiMaster WHERE     (nStokFisiID IN (@nStokFisiID, @lTransferFisiID)) and sFisTipi ='T' and dteFisTarihi = '" & sorgu_tarih_mdy(dteFisTarihi) & "'")
         comm.ExecuteNonQuery()
         conn.Close()
         comm = Nothing
@@ -264,6 +269,7 @@ Partial Public Class frm_tbTalep
         comm.Parameters.AddWithValue("@fisno", If(fisno, ""))
         comm.Parameters.AddWithValue("@izahat", If(izahat, ""))
         Dim sonuc As Decimal = sorgu_sayi(comm.ExecuteScalar, 0)
+        conn.Close()
         comm = Nothing
         conn = Nothing
         Return sonuc

@@ -52,7 +52,7 @@ Public Class MerkezTests
         Assert.Equal(1080D, CDec(Satir(frm, 0)("lTutari")))
         Assert.Equal({"CAY001", "SKR002"}, {Satir(frm, 0)("sKodu"), Satir(frm, 1)("sKodu")})
         Assert.Equal(1, frm.dg.CurrentRowIndex)
-        Assert.Equal(FormatNumber(0, 2), frm.txt_lYekun.Text)
+        Assert.Equal(FormatNumber(1080 * 1.2 + 440 * 1.1, 2), frm.txt_lYekun.Text)
     End Sub
 
     <Fact>

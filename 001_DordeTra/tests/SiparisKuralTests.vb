@@ -40,6 +40,17 @@ Public Class SiparisKuralTests
         Assert.Equal(CDec(lNet), Math.Round(Sayi("SELECT lTutari FROM tbSiparis WHERE lSiparisNo = 7"), 2))
     End Sub
 
+    <Fact>
+    Public Sub Sozlesme_fiyatinin_kdv_si_sozlesmenin_oraniyla_cikar()
+        KeyCode.sorgu_calistir("UPDATE tbProtokol SET nKdvOrani = 10")
+        Dim frm As frm_tbSiparis = Siparis_ac(2, 1, #12/15/2026#, 7)
+        Ekle(frm, "CAY001")
+
+        Assert.Equal(200D, Math.Round(CDec(Satir(frm, 0)("lDahilBrutFiyat")), 2))
+        Assert.Equal(181.82D, Math.Round(CDec(Satir(frm, 0)("lBrutFiyat")), 2))
+        Assert.Equal(10D, Sayi("SELECT nKdvOrani FROM tbSiparis WHERE lSiparisNo = 7"))
+    End Sub
+
     <Theory>
     <InlineData("10", "5", "0", 513)>
     <InlineData("150", "0", "0", 0)>

@@ -73,6 +73,12 @@ Public Class SiparisTests
         Assert.Equal(3D, Sayi("SELECT lMiktari FROM tbSiparis WHERE lSiparisNo = 7"))
         Assert.Equal(600D, Sayi("SELECT lTutari FROM tbSiparis WHERE lSiparisNo = 7"))
         Assert.Equal(1D, Sayi("SELECT COUNT(*) FROM tbSiparisAciklamasi WHERE lSiparisNo = 7"))
+
+        ' The header of a new order that can't be saved is reported.
+        frm = Siparis_ac(1, 1, #12/15/2026#, 8)
+        KeyCode.sorgu_calistir("ALTER TABLE tbSiparisAciklamasi RENAME TO tbSiparisAciklamasi_yok")
+        Assert.Equal({"Uyarı"}, Diyaloglar(Sub() Ekle(frm, "CAY001")))
+        Assert.Equal(1D, Sayi("SELECT COUNT(*) FROM tbSiparis WHERE lSiparisNo = 8"))
     End Sub
 
     <Fact>
@@ -85,11 +91,14 @@ Public Class SiparisTests
         Assert.Equal(900D, Math.Round(CDec(Satir(frm, 0)("lTutari")), 2))
         Assert.Equal(900D, Math.Round(Sayi("SELECT lTutari FROM tbSiparis WHERE lSiparisNo = 7"), 2))
         Assert.Equal(FormatNumber(1080, 2), frm.txt_lYekun.Text)
+        Assert.Equal("% " & FormatNumber(10, 2), frm.txt_nSatirIskontoYuzdesi.Text)
 
         frm.dg.CurrentCell = New DataGridCell(0, 2)
         frm.txt_sAra.Text = "beş"
         Assert.Equal({"Uyarı"}, Diyaloglar(Sub() frm.btn_degistir.PerformClick()))
         Assert.Equal(5D, Sayi("SELECT lMiktari FROM tbSiparis WHERE lSiparisNo = 7"))
+        Hucre(frm, 0, 2, "0")
+        Assert.Equal(1D, Sayi("SELECT lMiktari FROM tbSiparis WHERE lSiparisNo = 7"))
 
         Tus(frm.dg, Keys.Down)
         Application.DoEvents()
@@ -142,7 +151,12 @@ Public Class SiparisTests
         frm.btn_Kaydet.PerformClick()
         Assert.Equal(720D, Math.Round(Sayi("SELECT lTutari FROM tbSiparis WHERE lSiparisNo = 7"), 2))
 
+        frm.l_Isk5.Text = "50"
         frm.Button10.PerformClick()
+        Assert.Equal(Format(720 * 1.2, "#,0.##"), frm.l_NetTutar.Text)
+        frm.l_Isk5.Text = ""
+        Dogrula(frm.l_Isk1)
+        Assert.Equal(Format(720 * 1.2, "#,0.##"), frm.l_NetTutar.Text)
         frm.l_Miktar.Text = "9"
         frm.btn_Vazgec.PerformClick()
         Assert.Equal(0, frm.TabControl1.SelectedIndex)

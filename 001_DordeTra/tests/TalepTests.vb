@@ -109,6 +109,24 @@ Public Class TalepTests
         Assert.Equal("D001", dr("DEPO"))
         Assert.Equal("D002", dr("TDEPO"))
         Assert.Equal("6", dr("BELGENO"))
+
+        ' A header that can't be saved, with no depot chosen, is reported.
+        frm.sec_sDepo.SelectedIndex = -1
+        Assert.Equal({"Uyarı"}, Diyaloglar(Sub() Dogrula(frm.sec_sDepo)))
+
+        ' Under a culture with a decimal comma a fractional quantity and price are kept.
+        Dim kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+        Try
+            frm = Talep_ac()
+            Ekle(frm, "SKR002")
+            Hucre(frm, 0, 3, "2,5")
+            Hucre(frm, 0, 4, "12,75")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = kultur
+        End Try
+        dr = KeyCode.sorgu("SELECT * FROM ASTOKETIKETTALEPDETAY WHERE STOKKODU = 'SKR002'").Tables(0).Rows(0)
+        Assert.Equal({2.5D, 12.75D}, {CDec(dr("MIKTAR")), CDec(dr("FIYAT1"))})
     End Sub
 
     <Fact>
@@ -122,6 +140,7 @@ Public Class TalepTests
         frm = New frm_tbTalep With {.belgeind = belgeind, .sKullanici = "Satıcı", .sIslem = "Bekliyor...", .sFisTipi = "1", .sFiyat1 = "1"}
         frm.Show()
         Ekle(frm, "3*SKR002")
+        Hucre(frm, 1, 4, "1250")
         frm.TabControl1.SelectedIndex = 2
         Using port As New SeriPort(False)
             frm.sec_sComPort.Text = port.sPort
@@ -136,7 +155,24 @@ Public Class TalepTests
             Assert.Equal({"  CAY001 Siyah Çay 1 kg           2 ADET", "  SKR002 Toz Şeker 5 kg           3 ADET"}, {a4(17), a4(18)})
             Assert.StartsWith("  Kdv Dökümü", a4(19))
             Assert.Equal({"Satıcı", "120001", "Yıldız Market", "Cumhuriyet Cad. 5", "Kadıköy     1234567890"}, {a5(8).Trim, a5(10).Trim, a5(11).Trim, a5(12).Trim, a5(14).Trim})
-            Assert.Equal("  Toz Şeker 5 kg     ADET " & FormatNumber(220, 2) & "    " & FormatNumber(660, 2), a5(18))
+            Assert.Equal("  Toz Şeker 5 kg     ADET " & FormatNumber(1250, 2) & "  " & FormatNumber(3750, 2), a5(18))
+
+            ' Lines past a page's last rows go on on the next page, from row 17.
+            frm.TabControl1.SelectedIndex = 0
+            frm.sec_bBirlestir.Checked = False
+            frm.dg.CurrentCell = New DataGridCell(1, 0)
+            For i As Integer = 1 To 13
+                Ekle(frm, "CAY001")
+            Next
+            frm.TabControl1.SelectedIndex = 2
+            Using port2 As New SeriPort(False)
+                frm.sec_sComPort.Text = port2.sPort
+                Diyaloglar(Sub() frm.Button16.PerformClick(), DialogResult.Yes)
+                Dim uzun() As String = port2.Okunan("Toplam").Split(vbFormFeed)(1).Split({vbCrLf}, StringSplitOptions.None)
+                Assert.Equal(66, uzun.Length - 1)
+                Assert.Equal(15, uzun.Count(Function(s) s.Contains(" ADET ")))
+                Assert.StartsWith("  Kdv Dökümü", uzun(33 + 18))
+            End Using
         End Using
     End Sub
 
