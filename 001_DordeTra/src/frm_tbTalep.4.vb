@@ -52,13 +52,7 @@ Partial Public Class frm_tbTalep
         ' Each product row takes one line from row 17 on. With no rows, the separator falls on row
         ' 17.
         For Each dr_hareket In ds_hareket.Tables(0).Rows
-            ' A full page is printed and the lines go on from row 17 of a new one, leaving the
-            ' last two rows of the page for the totals.
-            If rownum > If(sec_sKagit.Text = "A5", 33, 48) - 3 Then
-                pr.Print()
-                pr.NewPage()
-                rownum = 17
-            End If
+            rownum = sayfa_devam(pr, rownum)
             urunler = KeyCode.degeruzunlukkontrol(dr_hareket("STOKKODU").ToString, 7)
             urunler = urunler & KeyCode.degeruzunlukkontrol(dr_hareket("MALINCINSI").ToString, 18)
             ' Line widths add up to 7 + 18 + 8 + 1 + 4 = 38 characters, written from column 2.
@@ -120,11 +114,7 @@ Partial Public Class frm_tbTalep
         Dim rownum As Integer = 17
         Dim dr_hareket As DataRow
         For Each dr_hareket In ds_hareket.Tables(0).Rows
-            If rownum > If(sec_sKagit.Text = "A5", 33, 48) - 3 Then
-                pr.Print()
-                pr.NewPage()
-                rownum = 17
-            End If
+            rownum = sayfa_devam(pr, rownum)
             urunler = KeyCode.degeruzunlukkontrol(dr_hareket("MALINCINSI").ToString, 18)
 
             ' Values 1 to 4 print the label count, then the quantity. Any other value prints no
@@ -160,6 +150,19 @@ Partial Public Class frm_tbTalep
         pr.NewPage()
         device.ClosePort()
     End Sub
+
+    ''' <summary>
+    ''' The row for the next product line: past the page's last rows but the two for the totals,
+    ''' the full page is printed and the lines go on from row 17 of a new one.
+    ''' </summary>
+    Private Function sayfa_devam(ByVal pr As SmartDevicePrintEngine, ByVal rownum As Integer) As Integer
+        If rownum > If(sec_sKagit.Text = "A5", 33, 48) - 3 Then
+            pr.Print()
+            pr.NewPage()
+            rownum = 17
+        End If
+        Return rownum
+    End Function
 
     Private Sub Button12_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Printing starts only after the user answers Yes, and No prints nothing.
