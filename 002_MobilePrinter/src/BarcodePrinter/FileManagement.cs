@@ -18,7 +18,6 @@ namespace MobilePrinter.BarcodePrinter {
             FileInfo fileInfo                  = null;
             byte[] fileData                    = null;
             int dataCnt                        = 0;
-            string tempStr1                    = "";
             byte[] tempData                    = null;
             byte[] tempData1                   = null;
             
@@ -79,7 +78,6 @@ namespace MobilePrinter.BarcodePrinter {
             string tempStr                     = "";
             byte[] fileData                    = null;
             int dataCnt                        = 0;
-            string tempStr1                    = "";
             byte[] tempData                    = null;
             byte[] tempData1                   = null;
             

@@ -61,7 +61,6 @@ namespace MobilePrinter.BarcodePrinter {
                     str = "";
                 }
             }
-            structFileList.items    = new string[i];
             structFileList.items    = FileNames;
             // count, not the length of items, gives how many entries hold names.
             if(structFileList.items != null){
@@ -295,7 +294,7 @@ namespace MobilePrinter.BarcodePrinter {
                 str1                   = "";
             }
             for(int j = i; j < count; j++){
-                if((byte)data[j] == 0x00){
+                if(data[j] == 0x00){
                     j++;
                 }
                 // "~&" ends the prompt text; j skips both mark bytes so the next check sees the

@@ -169,8 +169,7 @@ namespace MobilePrinter.Connectivity {
                 MessageBox.Show("Ethernet is not open.", "Etherent Error #0005",MessageBoxButtons.OK, MessageBoxIcon.Information);
                 return false;
             }
-            byte[] buf = new byte[1024];
-            buf = Encoding.Default.GetBytes(data);
+            byte[] buf = Encoding.Default.GetBytes(data);
             newclient.Send(buf, 0, buf.Length, SocketFlags.None);
             return true;
         }

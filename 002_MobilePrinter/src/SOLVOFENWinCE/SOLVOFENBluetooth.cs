@@ -88,7 +88,7 @@ namespace MobilePrinter
 
                 try
                 {
-                    StreamOut.Write(getcommand, 0, (bufferlength));
+                    StreamOut.Write(getcommand, 0, bufferlength);
                 }
                 catch (System.Exception ex)
                 {
@@ -173,11 +173,11 @@ namespace MobilePrinter
                 string stringcommand = "BARCODE ";
                 string stringparameter = x + "," + y;
                 string stringtype = "\"" + type + "\"";
-                string stringheight = "" + +height;
-                string stringhumanreadable = "" + +human_readable;
-                string stringrotation = "" + +rotation;
-                string stringnarrow = "" + +narrow;
-                string stringwide = "" + +wide;
+                string stringheight = "" + height;
+                string stringhumanreadable = "" + human_readable;
+                string stringrotation = "" + rotation;
+                string stringnarrow = "" + narrow;
+                string stringwide = "" + wide;
                 string stringinputin = "\"" + stringinput + "\"";
 
                 strcommand = stringcommand + stringparameter + " ," +
@@ -208,13 +208,13 @@ namespace MobilePrinter
                 string stringparameters = x + "," + y;
                 string stringsize = "\"" + size + "\"";
                 string stringrotation = "" + rotation;
-                string stringretationx = "" + x_multiplication;
-                string stringrotationy = "" + y_multiplication;
+                string stringmultiplicationx = "" + x_multiplication;
+                string stringmultiplicationy = "" + y_multiplication;
                 string stringinputin = "\"" + stringinput + "\"";
 
                 strcommand = stringcommand + stringparameters + " ,"
                                 + stringsize + " ," + stringrotation + " ," +
-                                stringretationx + " ," + stringrotationy + " ," + stringinputin + "\n";
+                                stringmultiplicationx + " ," + stringmultiplicationy + " ," + stringinputin + "\n";
                 byte[] getcommand = Encoding.Default.GetBytes(strcommand);
                 int bufferlength = getcommand.Length;
 
@@ -232,11 +232,9 @@ namespace MobilePrinter
 
             public void sendcommand(byte[] message)
             {
-                byte[] getcommand = message;
-
                 try
                 {
-                    StreamOut.Write(getcommand, 0, (int)(message.Length));
+                    StreamOut.Write(message, 0, message.Length);
                 }
                 catch (System.Exception ex)
                 {
@@ -300,7 +298,7 @@ namespace MobilePrinter
             /// </summary>
             public void downloadfile(string sourceFullFilePathWithFileName, string destinationFileNameInPrinter)
             {
-                String printFilename = "F,"; //for down load files
+                String memoryPrefix = "F,"; //for down load files
                 Byte[] printbuffer = null;
                 int intLength = 0;
                 string HeaderString = "";
@@ -315,7 +313,7 @@ namespace MobilePrinter
 
                 // The size in the header is the count actually read, which matches the data bytes
                 // appended.
-                HeaderString = string.Format("DOWNLOAD {0}\"{1}\",{2},", printFilename, destinationFileNameInPrinter, +intLength);
+                HeaderString = string.Format("DOWNLOAD {0}\"{1}\",{2},", memoryPrefix, destinationFileNameInPrinter, intLength);
 
                 //Create the header with the buffer.
                 byte[] HeaderStringByte = Encoding.Default.GetBytes(HeaderString);
@@ -341,11 +339,11 @@ namespace MobilePrinter
                 // waiting, once. A write error reaches the caller.
                 byte[] get_answer = new byte[1024];
 
-                int bufferlength = ((byte[])get_status).Length, bytelength = 0, i = 0;
+                int bufferlength = get_status.Length, bytelength = 0;
 
                 try
                 {
-                    StreamOut.Write(get_status, 0, (int)(bufferlength));
+                    StreamOut.Write(get_status, 0, bufferlength);
                 }
                 catch (System.Exception ex)
                 {
@@ -355,7 +353,7 @@ namespace MobilePrinter
 
                 System.Threading.Thread.Sleep(500);
 
-                bytelength = (int)(StreamIn.BytesToRead);
+                bytelength = StreamIn.BytesToRead;
 
                 while (bytelength > 0)
                 {

@@ -150,13 +150,13 @@ namespace MobilePrinter.SOLVOFENWinCE
             string commands = "";
 
             string xycommand = "TEXT "+x+","+y;
-            string typecommand = "\"" + size + "\"";
+            string sizecommand = "\"" + size + "\"";
             string rotationcommand = "" + rotation;
             string font_multiplication_xcommand = "" + x_multiplication;
             string font_multiplication_ycommand = "" + y_multiplication;
-            string contentcommand = "\"" + stringinput + "\""; ;
+            string contentcommand = "\"" + stringinput + "\"";
             
-            commands = xycommand + " ,"+typecommand+" ,"+rotationcommand+" ,"+font_multiplication_xcommand+" ,"+
+            commands = xycommand + " ,"+sizecommand+" ,"+rotationcommand+" ,"+font_multiplication_xcommand+" ,"+
                     font_multiplication_ycommand+" ,"+contentcommand + "\n";
 
             byte[] message = Encoding.Default.GetBytes(commands);
@@ -242,12 +242,11 @@ namespace MobilePrinter.SOLVOFENWinCE
         /// </summary>
         public void downloadfile(string sourceFullFilePathWithFileName, string destinationFileNameInPrinter)
         {
-            string imgMode = "F,";
+            string memoryPrefix = "F,";
             byte[] fileByteArray = null;
             int fileSize = 0;
-            string downLoadCommand1 = "";
+            string downloadCommand = "";
             byte[] finalMessage = null;
-            FileInfo fileinfo = new FileInfo(sourceFullFilePathWithFileName);
 
             FileStream file = File.OpenRead(sourceFullFilePathWithFileName);
             file.Seek(0, SeekOrigin.Begin);
@@ -257,18 +256,18 @@ namespace MobilePrinter.SOLVOFENWinCE
             fileSize = file.Read(fileByteArray, 0, fileByteArray.Length);
             file.Close();
 
-            downLoadCommand1 = string.Format("DOWNLOAD {0}\"{1}\",{2},", imgMode, destinationFileNameInPrinter, fileSize.ToString());
+            downloadCommand = string.Format("DOWNLOAD {0}\"{1}\",{2},", memoryPrefix, destinationFileNameInPrinter, fileSize.ToString());
            
             
-            byte[] commandByte1 = Encoding.Default.GetBytes(downLoadCommand1);
+            byte[] commandBytes = Encoding.Default.GetBytes(downloadCommand);
 
             // From here fileSize is the total message length. For example, a 100-byte file with a
             // 19-byte header gives 119.
-            fileSize += commandByte1.Length;
+            fileSize += commandBytes.Length;
             finalMessage = new byte[fileSize];
 
-            Array.Copy(commandByte1, 0, finalMessage, 0, commandByte1.Length);
-            Array.Copy(fileByteArray, 0, finalMessage, commandByte1.Length, fileByteArray.Length);
+            Array.Copy(commandBytes, 0, finalMessage, 0, commandBytes.Length);
+            Array.Copy(fileByteArray, 0, finalMessage, commandBytes.Length, fileByteArray.Length);
             if (fileSize > 0)
             {
                 client.Send(finalMessage, 0, fileSize, SocketFlags.None);
