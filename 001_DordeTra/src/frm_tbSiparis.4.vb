@@ -24,8 +24,7 @@ Partial Public Class frm_tbSiparis
 
             Dim lMiktari1 As Decimal
             Dim ISK1, ISK2, ISK3, ISK4, nIskonto As Decimal
-            Dim nIskontoYuzdesi, nIskontoYuzdesi2, nIskontoYuzdesi3 As Decimal
-            Dim lBrutFiyat2, lBrutFiyat3, lBrutFiyat4 As Decimal
+            Dim lIskontoluTutar As Decimal
             Dim lBrutFiyat As Decimal
             '///*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
             Dim lKdvTutar As Decimal
@@ -337,16 +336,11 @@ Partial Public Class frm_tbSiparis
                 dr_tbSiparis("nIskontoYuzdesi") = 0
             End Try
 
-            nIskontoYuzdesi = nIskonto
-
             '///*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
-            nIskontoYuzdesi2 = nIskonto * lMiktari1
-            ' nIskontoYuzdesi2, set just above, is the discounted line total as an amount, not a
-            ' percentage. Subtracting it from the undiscounted total leaves the discount amount.
-            nIskontoYuzdesi3 = (lBrutFiyat * lMiktari1) - nIskontoYuzdesi2
+            lIskontoluTutar = nIskonto * lMiktari1
             ' VAT is taken on the discounted total, not on lBrutTutar. Example: 85.5 times 2
             ' pieces is 171, and at nKdvOrani 18 the VAT is 30.78.
-            lKdvTutar = nIskontoYuzdesi2 * (dr_tbSiparis("nKdvOrani") / 100)
+            lKdvTutar = lIskontoluTutar * (dr_tbSiparis("nKdvOrani") / 100)
 
 
             ' Built after the clamping, so the text shows the rates actually used in the chain.
@@ -357,10 +351,10 @@ Partial Public Class frm_tbSiparis
 
             '///*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*-*
 
-            dr_tbSiparis("lTutari") = nIskontoYuzdesi2
+            dr_tbSiparis("lTutari") = lIskontoluTutar
             ' lBrutTutar is lMiktari1 times the undiscounted lBrutFiyat, so this is the total
             ' discount on the line. In the example that is 200 minus 171, giving 29.
-            dr_tbSiparis("lIskontoTutari") = dr_tbSiparis("lBrutTutar") - nIskontoYuzdesi2
+            dr_tbSiparis("lIskontoTutari") = dr_tbSiparis("lBrutTutar") - lIskontoluTutar
             dr_tbSiparis("lKdvTutari") = lKdvTutar
 
             ' Both names go into sSiparisiAlan, each passed through degeruzunlukkontrol with 30
@@ -426,12 +420,7 @@ Partial Public Class frm_tbSiparis
             ISK3 = 0
             ISK4 = 0
             nIskonto = 0
-            nIskontoYuzdesi = 0
-            nIskontoYuzdesi2 = 0
-            nIskontoYuzdesi3 = 0
-            lBrutFiyat2 = 0
-            lBrutFiyat3 = 0
-            lBrutFiyat4 = 0
+            lIskontoluTutar = 0
             lBrutFiyat = 0
             lKdvTutar = 0
 

@@ -259,7 +259,7 @@ Partial Public Class frm_tbSiparis
                 txt_sAra.Text = Replace(txt_sAra.Text, "*", ".")
                 txt_sAra.Text = Replace(txt_sAra.Text, "(", ".")
                 ' Assigning Text moves the caret, so it is put back at the end of the text.
-                txt_sAra.Select(Trim(Len(txt_sAra.Text)) - 0, 1)
+                txt_sAra.Select(Len(txt_sAra.Text), 1)
                 txt_sAra.ScrollToCaret()
             ElseIf lbl_info.Text = "Ekle" Then
 
@@ -267,7 +267,7 @@ Partial Public Class frm_tbSiparis
                 txt_sAra.Text = Replace(txt_sAra.Text, "#", "-")
                 txt_sAra.Text = Replace(txt_sAra.Text, ".", "*")
                 txt_sAra.Text = Replace(txt_sAra.Text, "(", "*")
-                txt_sAra.Select(Trim(Len(txt_sAra.Text)) - 0, 1)
+                txt_sAra.Select(Len(txt_sAra.Text), 1)
                 txt_sAra.ScrollToCaret()
             End If
         End If
@@ -426,10 +426,8 @@ Partial Public Class frm_tbSiparis
     ''' </summary>
     Private Sub degeryay(ByVal columnkriter As String, Optional ByVal bSatirDegistir As Boolean = True)
         Dim drStok As DataRow
-        Dim VARIABLE As Object
+        Dim deger As Object
         Dim rowcount As Integer = ds_tbSiparis.Tables(0).Rows.Count
-        Dim CurrentRowIndex As Integer
-        CurrentRowIndex = dg.CurrentRowIndex
         Dim yenirowindex As Integer = dg.CurrentRowIndex
         ' fark counts the current row itself. For example, with 10 rows and current index 3, fark
         ' is 7 and rows 3 to 9 are visited.
@@ -439,13 +437,13 @@ Partial Public Class frm_tbSiparis
         drStok = ds_tbSiparis.Tables(0).Rows.Item(dg.CurrentRowIndex)
         ' The value is read once, before the loop, so every row gets the current row's original
         ' value.
-        VARIABLE = drStok.Item("" & columnkriter & "")
+        deger = drStok.Item(columnkriter)
 
         For I = 1 To fark
             If bSatirDegistir Then
                 drStok = ds_tbSiparis.Tables(0).Rows.Item(yenirowindex)
                 drStok.BeginEdit()
-                drStok.Item("" & columnkriter & "") = VARIABLE
+                drStok.Item(columnkriter) = deger
                 drStok.EndEdit()
             End If
             ' Runs for every visited row, whether or not it was changed.
@@ -453,9 +451,8 @@ Partial Public Class frm_tbSiparis
 
             yenirowindex = yenirowindex + 1
         Next
-        VARIABLE = Nothing
+        deger = Nothing
         rowcount = Nothing
-        CurrentRowIndex = Nothing
         I = Nothing
     End Sub
 

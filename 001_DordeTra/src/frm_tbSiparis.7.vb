@@ -34,9 +34,7 @@ Partial Public Class frm_tbSiparis
     ''' </summary>
     Private Sub duzelt()
         If ds_tbSiparis.Tables(0).Rows.Count > 0 Then
-            Dim sec_colIndex = dg.CurrentCell.ColumnNumber
             Dim dr As DataRow
-            Dim ayar As Integer
             Select Case dg.CurrentRowIndex
                 Case 1
             End Select
@@ -52,7 +50,6 @@ Partial Public Class frm_tbSiparis
             l_Isk5.Enabled = True
 
 
-            ayar = 0
             l_Fiyat.Enabled = True
             dg.Focus()
             l_sKodu.Text = CType(dr("sKodu"), String)
@@ -110,22 +107,11 @@ Partial Public Class frm_tbSiparis
         Dim iskonto2 As Decimal = 0
         Dim iskonto3 As Decimal = 0
         Dim iskonto4 As Decimal = 0
-        Dim iskonto5 As Decimal = 0
-        Dim iskntoto As Decimal = 0
-        Dim BirimFiyatiıskontoluiskontolu As Decimal = 0
+        Dim BirimFiyatiIskontolu As Decimal = 0
         Dim lFiyat, fiyatXmiktar, Miktar As Decimal
         lFiyat = 0
         fiyatXmiktar = 0
         Miktar = 0
-        l_Isk1.Enabled = True
-        l_Isk2.Enabled = True
-        l_Isk3.Enabled = True
-        l_Isk4.Enabled = True
-        l_Isk5.Enabled = True
-
-        Dim ayar As Integer
-        ayar = 0
-
         l_Isk1.Enabled = True
         l_Isk2.Enabled = True
         l_Isk3.Enabled = True
@@ -149,23 +135,22 @@ Partial Public Class frm_tbSiparis
         iskonto2 = (iskonto1) * ((100 - l_Isk3.Text) / 100)
         iskonto3 = (iskonto2) * ((100 - l_Isk4.Text) / 100)
         iskonto4 = (iskonto3) * ((100 - sorgu_sayi(l_Isk5.Text, 0)) / 100)
-        iskntoto = iskonto4
 
         Try
             ' Net discount is the total cut from the list price, e.g. 100 falling to 85.5 gives
             ' 14.50. Text that cannot convert to a number lands in the Catch and shows 0.
-            l_Isk_Net.Text = Format(((l_Fiyat.Text - CDec(iskntoto)) / l_Fiyat.Text) * 100, "#,0.00")
+            l_Isk_Net.Text = Format(((l_Fiyat.Text - iskonto4) / l_Fiyat.Text) * 100, "#,0.00")
         Catch ex As Exception
             l_Isk_Net.Text = 0
         End Try
 
 
-        BirimFiyatiıskontoluiskontolu = iskntoto
-        fiyatXmiktar = CDec(iskntoto * Miktar)
+        BirimFiyatiIskontolu = iskonto4
+        fiyatXmiktar = iskonto4 * Miktar
 
         ' VAT is added on top of the discounted price, e.g. 85.5 at 8 gives 85.5 * 1.08 = 92.34.
         ' The total line does the same with the quantity.
-        l_NetFiyat.Text = Format(BirimFiyatiıskontoluiskontolu * ((l_KdvOrani.Text + 100) / 100), "#,0.##")
+        l_NetFiyat.Text = Format(BirimFiyatiIskontolu * ((l_KdvOrani.Text + 100) / 100), "#,0.##")
         l_NetTutar.Text = Format(fiyatXmiktar * ((l_KdvOrani.Text + 100) / 100), "#,0.##")
 
     End Sub
@@ -288,7 +273,7 @@ Partial Public Class frm_tbSiparis
             l_Fiyat.Text = Replace(l_Fiyat.Text, "#", "-")
 
             ' Puts the caret after the last character, so ScrollToCaret shows the end of the text.
-            l_Fiyat.Select(Trim(Len(l_Fiyat.Text)) - 0, 1)
+            l_Fiyat.Select(Len(l_Fiyat.Text), 1)
             l_Fiyat.ScrollToCaret()
 
         End If

@@ -66,7 +66,6 @@ Partial Class frm_tbSiparis
         Dim sConnection As New SqlConnection
         Dim sCommand As New SqlCommand
         Dim kayit As Long
-        Dim reader As SqlDataReader
         ' This local sConnection hides the field, so the connection string is read through
         ' Me.sConnection.
         sConnection = New SqlConnection(Me.sConnection)
@@ -109,7 +108,6 @@ Partial Class frm_tbSiparis
         Dim da As New SqlDataAdapter
         Dim ds As DataSet
         Const sTableName As String = "TABLE1"
-        Dim iRecordsAffected As Integer
 
         Dim sConnection As New SqlConnection(Me.sConnection)
         da.SelectCommand = s
@@ -119,7 +117,7 @@ Partial Class frm_tbSiparis
         If sConnection.State = ConnectionState.Closed Then sConnection.Open()
 
         ds = New DataSet
-        iRecordsAffected = da.Fill(ds, sTableName)
+        da.Fill(ds, sTableName)
 
         sConnection.Close()
 
@@ -177,7 +175,6 @@ Partial Class frm_tbSiparis
         Dim sConnection As New SqlServerCe.SqlCeConnection(KeyCode.sDatabase)
         Dim sCommand As New SqlServerCe.SqlCeCommand
         Dim nSiparisID As Object
-        Dim sKosul As String = ""
         sCommand.CommandTimeout = 0
         sCommand.Connection = sConnection
         If sConnection.State = ConnectionState.Closed Then sConnection.Open()
@@ -202,7 +199,6 @@ Partial Class frm_tbSiparis
         Dim sConnection As New SqlServerCe.SqlCeConnection(KeyCode.sDatabase)
         Dim sCommand As New SqlServerCe.SqlCeCommand
         Dim lSiparisNo As Decimal
-        Dim sKosul As String = ""
         sCommand.CommandTimeout = 0
         sCommand.Connection = sConnection
         If sConnection.State = ConnectionState.Closed Then sConnection.Open()
@@ -238,7 +234,6 @@ Partial Class frm_tbSiparis
         Dim sConnection As New SqlServerCe.SqlCeConnection(KeyCode.sDatabase)
         Dim sCommand As New SqlServerCe.SqlCeCommand
         Dim lBakiye As Object
-        Dim sKosul As String = ""
         sCommand.CommandTimeout = 0
         sCommand.Connection = sConnection
         If sConnection.State = ConnectionState.Closed Then sConnection.Open()
@@ -258,7 +253,6 @@ Partial Class frm_tbSiparis
     End Function
 
     Sub Dataload_tbSiparis(ByVal dteSiparisTarihi As String, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long)
-        Dim iRecordsAffected As Integer
         Try
 
             ' If the conversion throws, the date string is used as passed.
@@ -312,7 +306,7 @@ Partial Class frm_tbSiparis
         s.Connection = sConnection
         sConnection.Open()
 
-        iRecordsAffected = da.Fill(ds_tbSiparis, "Table1")
+        da.Fill(ds_tbSiparis, "Table1")
 
         sConnection.Close()
 
@@ -351,7 +345,6 @@ Partial Class frm_tbSiparis
     ''' </summary>
     Sub Dataload_tbSiparis_SQL(ByVal dteSiparisTarihi As String, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long)
         status = True
-        Dim iRecordsAffected As Integer
 
         Try
 
@@ -389,7 +382,7 @@ Partial Class frm_tbSiparis
         s.Connection = sConnection
         sConnection.Open()
 
-        iRecordsAffected = da.Fill(ds_tbSiparis, "Table1")
+        da.Fill(ds_tbSiparis, "Table1")
 
         sConnection.Close()
 
@@ -420,7 +413,6 @@ Partial Class frm_tbSiparis
 
     Sub Dataload_tbYekun(ByVal dteSiparisTarihi As String, ByVal nSiparisTipi As Integer, ByVal lSiparisNo As Long, ByVal nFirmaID As Long, Optional ByVal bMerkez As Boolean = False)
 
-        Dim iRecordsAffected As Integer
         Try
             dteSiparisTarihi = sorgu_tarih_mdy(dteSiparisTarihi)
         Catch ex As Exception
@@ -456,7 +448,7 @@ Partial Class frm_tbSiparis
         sorgu_txt_toplam = s.CommandText
         sConnection.Open()
 
-        iRecordsAffected = da.Fill(ds_tbSiparisToplam, "Table1")
+        da.Fill(ds_tbSiparisToplam, "Table1")
 
         sConnection.Close()
 
