@@ -53,7 +53,7 @@ Partial Public Class frm_tbTalep
             dcmd.CommandText = sorgu_query("SELECT BELGENO AS BELGENO FROM    ASTOKETIKETTALEPBASLIK WHERE IND = (SELECT MAX(IND) FROM    ASTOKETIKETTALEPBASLIK  )")
             sBelgeNo = sorgu_sayi(dcmd.ExecuteScalar, 1)
             dcon.Close()
-            If CStr(sBelgeNo).ToString = "" Then
+            If CStr(sBelgeNo) = "" Then
                 sBelgeNo = "000000"
             End If
         Catch ex As Exception
@@ -80,7 +80,7 @@ Partial Public Class frm_tbTalep
             dcon.Open()
         End If
         Dim ds As New DataSet()
-        Dim say As Integer = da.Fill(ds, "TABLE1")
+        da.Fill(ds, "TABLE1")
         dcon.Close()
         dcmd = Nothing
         dcon = Nothing
@@ -264,12 +264,8 @@ Partial Public Class frm_tbTalep
     Private Sub satir_ekle_stok_tek(ByVal yeni As Boolean, Optional ByVal miktarsec As Boolean = False)
 
         Dim yenikayit As DataRow
-        Dim snlikLot() As Integer
-        Dim i As Integer
-        Dim LotAciklama As String
         Dim BIRIM As Decimal
         BIRIM = 0
-        LotAciklama = i.ToString
         Dim kayit As DataRow
         kayit = ds_stok.Tables(0).Rows(0)
 
@@ -345,9 +341,6 @@ Partial Public Class frm_tbTalep
 
         yenikayit = Nothing
         kayit = Nothing
-        LotAciklama = Nothing
-        snlikLot = Nothing
-        i = 0
         BIRIM = 0
 
         dg.CurrentRowIndex = ds_hareket.Tables(0).Rows _

@@ -226,7 +226,7 @@ Partial Public Class frm_tbTalep
 
         conn.Open()
         Dim dtst As New DataSet()
-        Dim i As Integer = da.Fill(dtst, "HAREKET")
+        da.Fill(dtst, "HAREKET")
         conn.Close()
         conn = Nothing
         comm = Nothing
